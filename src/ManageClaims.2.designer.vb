@@ -1,0 +1,65 @@
+Partial Class ManageClaims
+    Inherits Melralin.Solutions.swfrmStandard.swfrmStandard
+
+    Friend WithEvents dtpToDate As Melralin.Solutions.swWindowControls.swDateTimePicker
+    Friend WithEvents dtpFromDate As Melralin.Solutions.swWindowControls.swDateTimePicker
+    Friend WithEvents lblToDate As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents SwLabel1 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents cmbInsurance As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents cmbOffice As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents cmbProvider As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents SwLabel13 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents SwLabel14 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents SwLabel2 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents cmbType As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents cmbStatus As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents SwLabel3 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtPatient As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents btnPatientSearch As System.Windows.Forms.Button
+    Friend WithEvents fgClaimsList As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents cbUseDates As Melralin.Solutions.swWindowControls.swCheckBox
+    Friend WithEvents pbSearchClaims As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents pbValidate As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents cbUsePatient As Melralin.Solutions.swWindowControls.swCheckBox
+    Friend WithEvents txtPatientId As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents pnlStats As System.Windows.Forms.Panel
+    Friend WithEvents txtRejected As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel7 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtFiled As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel8 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtPending As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel9 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtErrorFree As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel6 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtErrors As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel5 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtTotalClaims As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel4 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtNeedToVerify As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel10 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents pnlErrors As System.Windows.Forms.Panel
+    Friend WithEvents fgClaimErrors As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents pbCreateClaims As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents pbRemoveClaim As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SwLabel11 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents rbDetailsErrors As System.Windows.Forms.RadioButton
+    Friend WithEvents rbDetailsTransactions As System.Windows.Forms.RadioButton
+    Friend WithEvents rbDetailsCounts As System.Windows.Forms.RadioButton
+    Friend WithEvents fgTransactions As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents rbStatus As System.Windows.Forms.RadioButton
+    Friend WithEvents pbEditClaim As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
+    Friend WithEvents miGetPatientInfo As System.Windows.Forms.MenuItem
+    Friend WithEvents ContextMenu2 As System.Windows.Forms.ContextMenu
+    Friend WithEvents miReverse As System.Windows.Forms.MenuItem
+    Friend WithEvents miTimelyReport As System.Windows.Forms.MenuItem
+    Friend WithEvents pbPrint As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents rbSubmission As System.Windows.Forms.RadioButton
+    Friend WithEvents fgSubmissions As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents txtTotalBalance As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel12 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtTotalBilled As Melralin.Solutions.swWindowControls.swTextBox
+    Friend WithEvents SwLabel15 As Melralin.Solutions.swWindowControls.swLabel
+
+End Class

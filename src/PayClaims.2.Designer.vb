@@ -1,0 +1,65 @@
+Partial Class PayClaims
+    Inherits melralin.solutions.swfrmStandardSave.swfrmStandardSave
+
+    Friend WithEvents dtpToDate As Melralin.Solutions.swWindowControls.swDateTimePicker
+    Friend WithEvents dtpFromDate As Melralin.Solutions.swWindowControls.swDateTimePicker
+    Friend WithEvents lblToDate As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents SwLabel1 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents cmbInsurance As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents cmbPayment As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents SwLabel3 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents fgClaimsList As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents cbUseDates As Melralin.Solutions.swWindowControls.swCheckBox
+    Friend WithEvents pbSearchClaims As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents pbApplyPatientPayments As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents rbLineItemPosting As System.Windows.Forms.RadioButton
+    Friend WithEvents rbBulkPosting As System.Windows.Forms.RadioButton
+    Friend WithEvents lblPostingLevel As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents fgTransactions As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents cbIncludeSettled As Melralin.Solutions.swWindowControls.swCheckBox
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
+    Friend WithEvents miErase As System.Windows.Forms.MenuItem
+    Friend WithEvents pnlPatientPayment As System.Windows.Forms.Panel
+    Friend WithEvents cmbPaymentMethod As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents SwLabel4 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents SwLabel5 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents rbPatLinePosting As System.Windows.Forms.RadioButton
+    Friend WithEvents rbPatBulkPosting As System.Windows.Forms.RadioButton
+    Friend WithEvents dtpPaymentDate As Melralin.Solutions.swWindowControls.swDateTimePicker
+    Friend WithEvents SwLabel6 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents SwLabel7 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents pnlInsurancePayment As System.Windows.Forms.Panel
+    Friend WithEvents txtAmount As C1.Win.C1Input.C1NumericEdit
+    Friend WithEvents txtNote As System.Windows.Forms.TextBox
+    Friend WithEvents SwLabel9 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtPatAllocated As C1.Win.C1Input.C1NumericEdit
+    Friend WithEvents SwLabel8 As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents txtInsAllocated As C1.Win.C1Input.C1NumericEdit
+    Friend WithEvents ContextMenu2 As System.Windows.Forms.ContextMenu
+    Friend WithEvents miReverse As System.Windows.Forms.MenuItem
+    Friend WithEvents PatientPaymentsBulk As System.Windows.Forms.ContextMenu
+    Friend WithEvents miApplyPayment As System.Windows.Forms.MenuItem
+    Friend WithEvents miBulkChangeCopyDue As System.Windows.Forms.MenuItem
+    Friend WithEvents PatientPaymentsLine As System.Windows.Forms.ContextMenu
+    Friend WithEvents miApplyPaymentLine As System.Windows.Forms.MenuItem
+    Friend WithEvents miLineChangeCopyDue As System.Windows.Forms.MenuItem
+    Friend WithEvents miApplyPartialPaymentLine As System.Windows.Forms.MenuItem
+    Friend WithEvents SwButtonGeneric1 As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents cmbRemainder As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents pbDisburse As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents ContextMenu3 As System.Windows.Forms.ContextMenu
+    Friend WithEvents miClearLine As System.Windows.Forms.MenuItem
+    Friend WithEvents miClearGrid As System.Windows.Forms.MenuItem
+    Friend WithEvents ContextMenu4 As System.Windows.Forms.ContextMenu
+    Friend WithEvents mi90 As System.Windows.Forms.MenuItem
+    Friend WithEvents mi80 As System.Windows.Forms.MenuItem
+    Friend WithEvents mi70 As System.Windows.Forms.MenuItem
+    Friend WithEvents mi60 As System.Windows.Forms.MenuItem
+    Friend WithEvents cmbCases As Melralin.Solutions.swWindowControls.swComboBox
+    Friend WithEvents lblCase As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents pbDeselectAll As Melralin.Solutions.swWindowControls.swButton
+    Friend WithEvents pbSelectAll As Melralin.Solutions.swWindowControls.swButton
+    Friend WithEvents cmRespParty As System.Windows.Forms.ContextMenu
+
+End Class
