@@ -1,0 +1,18 @@
+' The start: reads the settings, opens the connections and shows the main window.
+Imports Melralin.Solutions.globals
+
+Module Program
+    <STAThread()>
+    Sub Main()
+        Application.EnableVisualStyles()
+        swglobals.gApplicationExeDirectory = Application.StartupPath
+        swglobals.gnEmployeeId = My.Settings.EmployeeId
+        swglobals.gTimeOffset = My.Settings.TimeOffset
+        swglobals.gCMS1500ExportPath = My.Settings.CMS1500ExportPath
+        For Each conn As SqlClient.SqlConnection In {swglobals.gDBConnection1, swglobals.gDBConnection2, swglobals.gDBConnection3}
+            conn.ConnectionString = My.Settings.ConnectionString
+            conn.Open()
+        Next
+        Application.Run(New MainWindow())
+    End Sub
+End Module
