@@ -15,6 +15,7 @@ install_packages() {
   [ -x /usr/sbin/vsftpd ] || need="$need vsftpd"
   [ -e /usr/share/fonts/truetype/dejavu/DejaVuSans.ttf ] || need="$need fonts-dejavu-core"
   command -v openssl >/dev/null || need="$need openssl"
+  command -v cupsd >/dev/null || need="$need cups printer-driver-cups-pdf"
   if [ -n "$need" ]; then
     apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q $need
   fi
@@ -65,10 +66,17 @@ start_ftp() {
   wait_port 2121
 }
 
+# start_printer: a PDF printer (CUPS-PDF, output in ~/PDF) for the print jobs.
+start_printer() {
+  pgrep -x cupsd >/dev/null || cupsd
+  lpstat -p PDF >/dev/null 2>&1 || { lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E && lpadmin -d PDF; }
+}
+
 start_services() {
   install_packages
   mkdir -p /var/lib/billing/{export,responses,responses/processed,edi270,edi271,edi271/processed,cms1500}
   start_postgres "$1" "$3"
   start_sqlserver "$1" "$2"
   start_ftp
+  start_printer
 }

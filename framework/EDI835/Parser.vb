@@ -1,9 +1,9 @@
 ' Parser for X12 835 remittance files (005010X221A1): checks (ST/SE with BPR, TRN, N1),
 ' claims (CLP, NM1*QC, DTM), service lines (SVC, DTM, AMT*B6) and CAS adjustments at claim
-' and line level, plus a PDF listing of the file.
+' and line level. The PDF listing is in Report.vb.
 Namespace EDI_835_Parser
 
-    Public Class Parser
+    Partial Public Class Parser
 
         Private mPath As String
         Private mControlNumber As String = ""
