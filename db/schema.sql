@@ -22,7 +22,6 @@ CREATE TABLE IF NOT EXISTS billing_settings (
   edi270_path varchar(255),
   edi270_processed_path varchar(255),
   edi_processed271 varchar(255),
-  cms1500_export_path varchar(255),
   auto_ftp varchar(1),
   days_to_keep integer,
   remove_after_comma_prov_last_name varchar(1)
@@ -64,6 +63,21 @@ CREATE TABLE IF NOT EXISTS employees (
   employee_id integer PRIMARY KEY,
   first_name varchar(50),
   last_name varchar(50)
+);
+
+-- Who did what (AuditInsert).
+CREATE TABLE IF NOT EXISTS audit_log (
+  audit_dt timestamp,
+  employee_id integer,
+  screen_id integer,
+  patient_id integer,
+  case_id integer,
+  record_id integer,
+  description varchar(255),
+  audit_values text,
+  table_name varchar(50),
+  key_value varchar(50),
+  action varchar(1)
 );
 
 -- Lookup list behind a swComboBox ZComboBoxId (ids of lists kept in other tables: combo_ids.txt).
@@ -507,8 +521,6 @@ CREATE TABLE IF NOT EXISTS patient_payment (
   writeoff numeric(12,2),
   create_employee_id integer,
   create_dt timestamp,
-  update_employee_id integer,
-  update_dt timestamp,
   row_version integer
 );
 
@@ -563,8 +575,6 @@ CREATE TABLE IF NOT EXISTS patient_payment_detail (
   ins2_adj_amt_4 numeric(12,2),
   create_employee_id integer,
   create_dt timestamp,
-  update_employee_id integer,
-  update_dt timestamp,
   row_version integer
 );
 
@@ -684,7 +694,6 @@ CREATE TABLE IF NOT EXISTS insurance_payments (
   notes text,
   create_employee_id integer,
   create_dt timestamp,
-  update_employee_id integer,
   update_dt timestamp,
   row_version integer
 );
@@ -745,13 +754,13 @@ CREATE TABLE IF NOT EXISTS edi_835_claims (
 
 -- Rows the jobs need ---------------------------------------------------------------------------
 
--- Folders (the start creates them): 837 export, 835 responses and their archive, 270 requests,
--- 271 responses (read from edi270_processed_path) and their archive, CMS-1500 text/PDF export.
+-- Folders (scripts/services.sh makes them): 837 export, 835 responses and their archive, 270 requests,
+-- 271 responses (read from edi270_processed_path) and their archive.
 INSERT INTO billing_settings (billing_settings_id, export_path, electronic_response_path, processed_edi835_path,
-  auto_edi835, edi270_path, edi270_processed_path, edi_processed271, cms1500_export_path, auto_ftp, days_to_keep,
+  auto_edi835, edi270_path, edi270_processed_path, edi_processed271, auto_ftp, days_to_keep,
   remove_after_comma_prov_last_name)
-VALUES (1, '/var/lib/billing/export', '/var/lib/billing/835', '/var/lib/billing/835/processed',
-  'N', '/var/lib/billing/270', '/var/lib/billing/271', '/var/lib/billing/271/processed', '/var/lib/billing/cms1500', 'Y', 30,
+VALUES (1, '/var/lib/billing/export', '/var/lib/billing/responses', '/var/lib/billing/responses/processed',
+  'N', '/var/lib/billing/edi270', '/var/lib/billing/edi271', '/var/lib/billing/edi271/processed', 'Y', 30,
   'Y')
 ON CONFLICT DO NOTHING;
 

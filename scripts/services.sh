@@ -4,7 +4,7 @@
 # Usage: source scripts/services.sh; start_services DATABASE PORT [fresh]
 set -e
 ROOT="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
-export MONO_IOMAP=all
+export MONO_IOMAP=all PGOPTIONS="-c client_min_messages=warning"
 
 install_packages() {
   local need=""
@@ -35,8 +35,9 @@ start_postgres() {
   [ "$2" = fresh ] && dropdb --if-exists "$db"
   if ! psql -lqt | cut -d'|' -f1 | grep -qw "$db"; then
     createdb "$db"
-    psql -q -v ON_ERROR_STOP=1 -d "$db" -f "$ROOT/db/schema.sql" -f "$ROOT/db/tsql.sql" >/dev/null
+    psql -q -v ON_ERROR_STOP=1 -d "$db" -f "$ROOT/db/schema.sql" >/dev/null
   fi
+  psql -q -v ON_ERROR_STOP=1 -d "$db" -f "$ROOT/db/tsql.sql" >/dev/null
 }
 
 wait_port() {

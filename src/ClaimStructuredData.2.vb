@@ -1825,7 +1825,7 @@ Partial Public Class ClaimStructuredData
                 SQL = "select o.name officeName, o.address1, o.address2, o.city, o.state, o.zip, o.phone1, o.npi, o.tax_id, o.location_no, o.clia_no " & _
                     "from offices o " & _
                     "where o.main_practice='Y'"
-                dr = dbHelper.ExecuteReader(TmpConnection, CommandType.Text, SQL)
+                dr = dbHelper.ExecuteReader(TmpConnection1, CommandType.Text, SQL)
                 Do While dr.Read
                     main_practice_npi = sNullToEmpty(dr("npi"))
                     main_practice_tax_id = sNullToEmpty(dr("tax_id")).Replace("-", "")
@@ -1944,7 +1944,7 @@ Partial Public Class ClaimStructuredData
                     SQL = "Select p.provider_id " & _
                        "FROM visits v,phys_exam_daily_treatments c,  patient_payment pp, providers p " & _
                        "WHERE pp.payment_id =" & _paymentId.ToString & " And pp.payment_dt = v.visit_date and pp.patient_id=v.patient_id and pp.case_id=v.case_id And v.visit_id=c.visit_id  and c.treating_provider_id=p.provider_id "
-                    dr = dbHelper.ExecuteReader(TmpConnection, CommandType.Text, SQL)
+                    dr = dbHelper.ExecuteReader(TmpConnection1, CommandType.Text, SQL)
                     Do While dr.Read
                         _providerId = intNullToEmpty(dr("provider_id"))
                     Loop

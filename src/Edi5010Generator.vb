@@ -1,6 +1,5 @@
 Imports swfrm_standard = melralin.windows.forms_classic
 Imports swdb = melralin.solutions.swdbhelper
-Imports melralin = melralin.solutions
 Imports melralin.solutions.globals.swglobals
 Imports System.Data.SqlClient
 Imports System.Text

@@ -37,7 +37,7 @@ Partial Public Class InsurancePaymentEdit
         'set default VALUE
         Me.dtpPaymentDate.bInitializing = False
         Me.dtpPaymentDate.bStayFalse = False
-        Me.dtPAymentDate.Checked = True
+        Me.dtpPaymentDate.Checked = True
 
         If Me.bNew Then
             'DefaultForm Values
@@ -47,7 +47,7 @@ Partial Public Class InsurancePaymentEdit
             ' New payments start as Unallocated and the status is locked.
             Me.cmbStatus.Enabled = False
 
-            Me.dtPAymentDate.Value = Today
+            Me.dtpPaymentDate.Value = Today
 
             Me.cmbOfficeId.SelectedValue = 1
 

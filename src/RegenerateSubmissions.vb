@@ -19,7 +19,7 @@ Public Class RegenerateSubmissions
             "from submitted_claim s join patient_claims c on s.claim_id = c.claim_id join patient p on c.patient_id = p.patient_id " &
             "where s.batch_id = @batch order by c.claim_id", New SqlParameter("@batch", BatchId)))
         claims.DataSource = table
-        Dim dr As SqlDataReader = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, "select export_path from billing_settings where id = 1")
+        Dim dr As SqlDataReader = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, "select export_path from billing_settings where billing_settings_id = 1")
         Dim path As String = ""
         If dr.Read() Then path = IO.Path.Combine(swglobals.sNullToEmpty(dr("export_path")), FileName)
         dr.Close()

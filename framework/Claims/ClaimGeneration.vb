@@ -17,12 +17,18 @@ Namespace SchedulerGlobals
                 " and d.cpt_code_id = t.cpt_code_id and t.type = 'Billing' and p.claim_generated is null and p.reversed is null and c.insurance_id > 0 "
             Dim found As New DataTable
             Using cn As SqlClient.SqlConnection = OpenClaimsConnection()
-                ' Another machine generating claims holds the flag; GenerateClaims' reset clears a stale one.
-                If ToInt(Scalar(cn, Nothing, "select count(*) from scheduler_settings where generating_claims = 'Y'")) > 0 Then
-                    MessageBox.Show("Claims are being generated on another machine. Please try again when it has finished.", "Generate Claims", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Return 0
-                End If
-                Exec(cn, Nothing, "update scheduler_settings set generating_claims = 'Y'")
+                ' Another run holding the flag is waited for up to 30 seconds; GenerateClaims' reset
+                ' clears a flag a dead session left.
+                Dim waited As Integer = 0
+                While Exec(cn, Nothing, "update scheduler_settings set generating_claims = 'Y' where generating_claims is null or generating_claims <> 'Y'") = 0 _
+                    AndAlso ToInt(Scalar(cn, Nothing, "select count(*) from scheduler_settings")) > 0
+                    If waited >= 30000 Then
+                        MessageBox.Show("Claims are being generated on another machine. Please try again when it has finished.", "Generate Claims", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Return 0
+                    End If
+                    Threading.Thread.Sleep(500)
+                    waited += 500
+                End While
                 Try
                     If DetailIds IsNot Nothing AndAlso DetailIds.Count > 0 Then
                         ' Chosen lines, read in groups so the parameter count stays small.

@@ -117,7 +117,7 @@ Namespace Melralin.Solutions.swWindowControls
             End Set
         End Property
 
-        Public Function IndexOfValue(ByVal value As Object) As Integer
+        Private Function IndexOfValue(ByVal value As Object) As Integer
             If value Is Nothing OrElse IsDBNull(value) Then Return -1
             For i As Integer = 0 To Items.Count - 1
                 Dim v As Object = Items(i)
@@ -142,10 +142,10 @@ Namespace Melralin.Solutions.swWindowControls
         End Property
     End Class
 
-    ''' <summary>A date picker bound to a date column. A Custom-format picker shows a blank box while
-    ''' unchecked (no date) and the short date once checked; a value picked by the user checks it.
-    ''' bSkipValueChangedFormating leaves the format alone; bInitializing ignores value changes
-    ''' (set while a record is shown); bStayFalse keeps it unchecked.</summary>
+    ''' <summary>A date picker bound to a date column. bStayFalse marks "no date" (a null column):
+    ''' the picker stays unchecked and a Custom-format picker shows a blank box; a date picked by the
+    ''' user clears it, unless bSkipValueChangedFormating. bInitializing ignores value changes (set
+    ''' while a record is shown).</summary>
     Public Class swDateTimePicker
         Inherits DateTimePicker
 
@@ -184,8 +184,8 @@ Namespace Melralin.Solutions.swWindowControls
         End Sub
 
         Private Sub ApplyFormat()
-            If bSkipValueChangedFormating OrElse Format <> DateTimePickerFormat.Custom Then Return
-            CustomFormat = If(MyBase.Checked, Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, " ")
+            If Format <> DateTimePickerFormat.Custom Then Return
+            CustomFormat = If(bStayFalse AndAlso Not MyBase.Checked, " ", Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern)
         End Sub
     End Class
 

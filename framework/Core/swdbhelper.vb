@@ -45,9 +45,12 @@ Namespace Melralin.Solutions.swdbhelper
 
 End Namespace
 
-' The same helper under the other name the files import.
-Namespace dbhelper
+' The same helper under the other names the files use: dbhelper.dbHelper (an alias) and dbHelper.
+' A class, not a namespace: a global namespace "dbhelper" would hide the imported dbHelper class.
+Public Class dbhelper
+    Inherits Melralin.Solutions.swdbhelper.dbHelper
+
     Public Class dbHelper
         Inherits Melralin.Solutions.swdbhelper.dbHelper
     End Class
-End Namespace
+End Class

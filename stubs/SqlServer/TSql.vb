@@ -3,6 +3,7 @@
 '   datediff(day, a, b) / dateadd(d, n, x)  ->  the unit word quoted: datediff('day', a, b)
 '   DECLARE / SET @v = / SELECT @v =        ->  run by the session; later @v  ->  CAST('value' AS type)
 '   @name of an sp_executesql parameter     ->  $n, or a quoted literal for strings (see ParamBinder.Ref)
+'   offset used as a column name        ->  "offset"
 '   3group (number glued to a word)         ->  3 group   (PostgreSQL 15 calls it trailing junk)
 '   [name] -> name or "name",  #temp -> pg_temp.temp
 '   statements without ';' between them are split where a new DECLARE/SET/SELECT/INSERT/UPDATE/DELETE starts
@@ -228,10 +229,16 @@ Friend Module TSql
             Dim w = toks(sigIdx(n)).ToLowerInvariant()
             If (w = "datediff" OrElse w = "dateadd") AndAlso toks(sigIdx(n + 1)) = "(" AndAlso IsWord(toks(sigIdx(n + 2))) Then quote.Add(sigIdx(n + 2))
         Next
+        ' offset is a plain column name in T-SQL but reserved in PostgreSQL: quoted unless it starts an OFFSET n clause.
+        For n = 0 To sigIdx.Count - 1
+            If toks(sigIdx(n)).ToLowerInvariant() = "offset" AndAlso (n + 1 = sigIdx.Count OrElse Not (Char.IsDigit(toks(sigIdx(n + 1))(0)) OrElse toks(sigIdx(n + 1))(0) = "@"c)) Then quote.Add(-sigIdx(n) - 1)
+        Next
         For k = 0 To toks.Count - 1
             Dim t = toks(k)
             If quote.Contains(k) Then
                 sb.Append("'").Append(t).Append("'")
+            ElseIf quote.Contains(-k - 1) Then
+                sb.Append("""").Append(t.ToLowerInvariant()).Append("""")
             ElseIf t(0) = "@"c AndAlso Not t.StartsWith("@@") AndAlso vars.ContainsKey(t.ToLowerInvariant()) Then
                 sb.Append(Literal(vars(t.ToLowerInvariant())))
             ElseIf t(0) = "@"c AndAlso prms IsNot Nothing AndAlso prms.All.ContainsKey(t) Then

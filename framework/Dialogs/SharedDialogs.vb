@@ -1,0 +1,129 @@
+' Shared screens of the scheduler: item picker and report viewer.
+Imports System.Data.SqlClient
+Imports System.Drawing.Printing
+Imports Melralin.Solutions.globals
+Imports Melralin.Solutions.swdbhelper
+
+Namespace SchedulerShared
+
+    ''' <summary>Picks an item of a list (1: insurers); the choice comes back through GenericSelectItem.</summary>
+    Public Class GenericSelectItem
+        Inherits Form
+
+        Public Event GenericSelectItem(ByVal Id As Integer, ByVal Name As String)
+
+        Private ReadOnly lstItems As New ListBox With {.Dock = DockStyle.Fill}
+        Private ReadOnly btnSelect As New Button With {.Dock = DockStyle.Bottom, .Text = "Select"}
+
+        Public Sub New(ByVal ItemType As Integer)
+            Text = "Select Insurance"
+            Size = New Size(360, 420)
+            Controls.Add(lstItems)
+            Controls.Add(btnSelect)
+            lstItems.DisplayMember = "Value"
+            Dim dr As SqlDataReader = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text,
+                "select insurance_id, name from insurance order by name")
+            Do While dr.Read()
+                lstItems.Items.Add(New KeyValuePair(Of Integer, String)(CInt(dr("insurance_id")), swglobals.sNullToEmpty(dr("name"))))
+            Loop
+            dr.Close()
+            AddHandler btnSelect.Click, Sub() Choose()
+            AddHandler lstItems.DoubleClick, Sub() Choose()
+        End Sub
+
+        Private Sub Choose()
+            If lstItems.SelectedItem Is Nothing Then
+                MessageBox.Show("Please select an item.")
+                Exit Sub
+            End If
+            Dim item = CType(lstItems.SelectedItem, KeyValuePair(Of Integer, String))
+            RaiseEvent GenericSelectItem(item.Key, item.Value)
+            Close()
+        End Sub
+    End Class
+
+    ''' <summary>Looks up the report definitions by type.</summary>
+    Public Class SchedulerReports
+        Public Function GetC1Report(ByVal type As ReportViewer.ReportType) As String
+            Return If(type = ReportViewer.ReportType.rptEOB, "Explanation of Benefits", "Electronic Billing Summary")
+        End Function
+    End Class
+
+    ''' <summary>Shows a report of the claims given in a print preview.</summary>
+    Public Class ReportViewer
+        Inherits Form
+
+        Public Enum ReportType
+            EBillingSummary
+            rptEOB
+        End Enum
+
+        Private ReadOnly preview As New PrintPreviewControl With {.Dock = DockStyle.Fill, .Zoom = 1}
+        Private ReadOnly document As New PrintDocument()
+        Private ReadOnly table As New DataTable()
+        Private ReadOnly title As String
+        Private printedRow As Integer
+
+        ''' <summary>The EOB of the claim in gTempInteger1.</summary>
+        Public Sub New(ByVal type As ReportType, ByVal PatientId As Integer, ByVal CaseId As Integer, ByVal parameters As Object, ByVal report As String)
+            Me.New(report, "select a.payment_dt as ""Date"", a.trans_code as ""Transaction"", a.trans_amt as ""Amount"", a.detail_id as ""Line"" " &
+                "from insurance_payment_distribution a where a.claim_id = @claim order by a.payment_dt, a.detail_id",
+                New SqlParameter("@claim", SchedulerGlobals.globals.gTempInteger1))
+        End Sub
+
+        ''' <summary>The e-billing summary of the claims in ClaimIds.</summary>
+        Public Sub New(ByVal type As ReportType, ByVal PatientId As Integer, ByVal CaseId As Integer, ByVal OfficeId As Integer,
+                       ByVal FromDate As String, ByVal ToDate As String, ByVal ProviderId As Integer, ByVal StartDate As Object,
+                       ByVal EndDate As Object, ByVal Amount1 As Decimal, ByVal Amount2 As Decimal, ByVal Amount3 As Decimal,
+                       ByVal Rate1 As Double, ByVal Rate2 As Double, ByVal Amount4 As Decimal, ByVal ClaimIds As ArrayList, ByVal Filter As String)
+            Me.New(SchedulerGlobals.globals.gSchedulerReports.GetC1Report(type),
+                "select a.claim_id as ""Claim"", p.last_name + ', ' + p.first_name as ""Patient"", i.name as ""Insurance"", " &
+                "a.claim_type as ""Type"", a.status as ""Status"", a.total_amt as ""Billed"", a.balance as ""Balance"" " &
+                "from patient_claims a join patient p on a.patient_id = p.patient_id left join insurance i on a.insurance_id = i.insurance_id " &
+                "where a.claim_id in (" & String.Join(",", ClaimIds.ToArray().Select(Function(id) CInt(id).ToString()).ToArray()) & ") order by 2")
+        End Sub
+
+        Private Sub New(ByVal reportTitle As String, ByVal sql As String, ByVal ParamArray params() As SqlParameter)
+            title = reportTitle
+            Text = reportTitle
+            Size = New Size(900, 700)
+            Controls.Add(preview)
+            table.Load(dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, sql, params))
+            AddHandler document.BeginPrint, Sub() printedRow = 0
+            AddHandler document.PrintPage, AddressOf PrintPage
+            preview.Document = document
+        End Sub
+
+        Private Sub PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+            Dim font As New Font("Arial", 9)
+            Dim y As Single = e.MarginBounds.Top
+            Dim width As Single = e.MarginBounds.Width / Math.Max(1, table.Columns.Count)
+            e.Graphics.DrawString(title, New Font("Arial", 14, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left, y)
+            y += 30
+            For c As Integer = 0 To table.Columns.Count - 1
+                e.Graphics.DrawString(table.Columns(c).ColumnName, New Font(font, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left + c * width, y)
+            Next
+            y += 20
+            Do While printedRow < table.Rows.Count AndAlso y < e.MarginBounds.Bottom
+                For c As Integer = 0 To table.Columns.Count - 1
+                    Dim value As Object = table.Rows(printedRow)(c)
+                    Dim text As String = If(TypeOf value Is Decimal, CDec(value).ToString("c"), If(TypeOf value Is Date, CDate(value).ToString("MM/dd/yyyy"), value.ToString()))
+                    e.Graphics.DrawString(text, font, Brushes.Black, New RectangleF(e.MarginBounds.Left + c * width, y, width, 18))
+                Next
+                y += 18
+                printedRow += 1
+            Loop
+            e.HasMorePages = printedRow < table.Rows.Count
+        End Sub
+    End Class
+End Namespace
+
+Namespace SchedulerGlobals
+    Partial Public Module globals
+        Public gSchedulerReports As New SchedulerShared.SchedulerReports
+
+        Public Enum Search_Type
+            Patient = 3
+        End Enum
+    End Module
+End Namespace
