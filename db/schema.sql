@@ -766,14 +766,15 @@ ON CONFLICT DO NOTHING;
 
 INSERT INTO scheduler_settings (scheduler_settings_id, generating_claims) VALUES (1, 'N') ON CONFLICT DO NOTHING;
 
--- The clearinghouse the 837 files go to: an FTP server on this machine.
+-- The clearinghouse the 837 files go to: an FTP server on this machine. The interchange ids hold the
+-- ISA05/ISA07 qualifier by description (ZZ); no ISA authorization or password (00).
 INSERT INTO clearinghouses (clearinghouse_id, clearinghouse_name, status, authorization_number,
   application_sender_code, application_receiver_code, interchange_sender_id, interchange_receiver_id,
   test_mode, trim_trailing_spaces, no_leading_zeroes_batch, contact_name, phone, ext, fax, email,
   user_name, password, ftp_site, ftp_port, ftp_user, ftp_password, ftp_remote_path, export_folder)
-VALUES (1, 'Local Clearinghouse', 'Active', '', 'BILLING', 'CLEARINGHOUSE', 'BILLING', 'CLEARINGHOUSE',
+VALUES (1, 'Local Clearinghouse', 'Active', '', 'BILLING', 'CLEARINGHOUSE', 'Mutually Defined', 'Mutually Defined',
   'Y', 'N', 'N', 'Billing Office', '5550100100', '', '', 'billing@localhost',
-  'billing', 'billing', '127.0.0.1', 2121, 'billing', 'billing', '/', '/var/lib/billing/export')
+  NULL, NULL, '127.0.0.1', 2121, 'billing', 'billing', '/', '/var/lib/billing/export')
 ON CONFLICT DO NOTHING;
 
 -- The user the program runs as (gnEmployeeId 1); postings name their employee by this id.

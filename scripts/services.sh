@@ -4,7 +4,7 @@
 # Usage: source scripts/services.sh; start_services DATABASE PORT [fresh]
 set -e
 ROOT="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
-export MONO_IOMAP=all PGOPTIONS="-c client_min_messages=warning"
+export LANG=en_US.UTF-8 MONO_IOMAP=all PGOPTIONS="-c client_min_messages=warning"
 
 install_packages() {
   local need=""

@@ -805,8 +805,8 @@ Partial Public Class AccountsReceivable
     ''' Builds a new tab with a per-patient breakdown for one insurer and range. An InsuranceId
     ''' above 0 selects that insurer's claims, 0 selects cash, and the name Totals selects both with
     ''' no insurer filter. DaysPastDue is one of the codes set in fgInsPastDue_Click; an empty code
-    ''' takes every range. If none of these cases applies, no select is built and the command holds
-    ''' only the order clause.
+    ''' takes every range. If none of these cases applies, no select is built and the tab is left
+    ''' empty.
     ''' </summary>
     Private Sub CreateDetails(ByVal InsuranceId As Integer, ByVal InsuranceName As String, ByVal DaysPastDue As String)
         Dim sSql As String = ""
@@ -1517,7 +1517,7 @@ Partial Public Class AccountsReceivable
             End If
 
             ' Calculate the past 365+ Days
-            If DaysPastDue = "365Plus" Or DaysPastDue = "" Then
+            If cbInclude365Days.Checked And (DaysPastDue = "365Plus" Or DaysPastDue = "") Then
                 If Not sSql = "" Then
                     sSql &= " union all "
                 End If
@@ -1537,12 +1537,14 @@ Partial Public Class AccountsReceivable
                 "and b.payment_id = c.payment_id " & _
                 "and reversed is null " & _
                 "and not exists (select * from patient_claims_payments d where b.payment_id = d.payment_id )"
-                sSql &= "and DATEDIFF(day,b.payment_dt,dbo.offsetdate(" & gTimeOffset.ToString & ")) > 365 and c.pat_balance > 0 "
+                sSql &= "and DATEDIFF(day,b.payment_dt,dbo.offsetdate(" & gTimeOffset.ToString & ")) > 364 and c.pat_balance > 0 "
                 sSql &= " and b.patient_id = d.patient_id and b.case_id = d.case_id and d.insurance_id is null " & sIncludeInactive & sDateSql
                 sSql &= "group by  a.patient_id,a.first_name, a.last_name, a.middle_initial, a.nick_name "
             End If
 
         End If
+        ' No cash select has a PatBal label, so the Cash row's Pat Bal builds no select: the tab stays empty.
+        If sSql = "" Then Exit Sub
         ' Column 4 is last_name and column 2 is patient_id. The loop starts a new row whenever
         ' patient_id changes, so all rows for one patient must arrive together. Sorting by last
         ' name alone could interleave two patients who share a surname, so patient_id breaks the

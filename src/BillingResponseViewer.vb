@@ -511,6 +511,8 @@ Public Class BillingResponseViewer
                                 InsertEDIClaimToTable(ClaimRow("Claim Number"), ClaimRow("Filed"), check_id)
                                 row.Item("Filed") = "Y"
                                 row.Item("Status") = "Completed"
+                                ClaimRow.Item("Filed") = "Y"
+                                ClaimRow.Item("Status") = "Completed"
                             End If
                         End If
                     Next

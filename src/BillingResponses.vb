@@ -85,7 +85,7 @@ Public Class BillingResponses
                     rw("Response File") = file
                     ' Keeps only the bare file name; the status lookup matches on it, and archive,
                     ' viewer and PDF rebuild the full path from it.
-                    rw("Response File") = rw("Response File").Replace(electronic_response_path & "\", "")
+                    rw("Response File") = rw("Response File").Replace(electronic_response_path & Path.DirectorySeparatorChar, "")
                     rw("Date") = System.IO.File.GetLastWriteTime(file)
 
                 Next

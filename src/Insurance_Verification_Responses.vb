@@ -21,7 +21,7 @@ Public Class Insurance_Verification_Responses
                     item("Response File") = file
                     ' Only the file name is shown; the click and archive code rebuild the full
                     ' path by putting the folder and "\" back in front.
-                    item.Item("Response File") = item.Item("Response File").Replace(electronic_response_path & "\", "")
+                    item.Item("Response File") = item.Item("Response File").Replace(electronic_response_path & Path.DirectorySeparatorChar, "")
                     item("Date") = System.IO.Directory.GetCreationTime(file)
                 Next
             Else

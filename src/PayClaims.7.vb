@@ -296,7 +296,7 @@ Partial Public Class PayClaims
     End Sub
 
     ''' <summary>
-    ''' Save's checks: an insurance payment needs a chosen check, something entered on a line, and
+    ''' Save's checks: an insurance payment needs a chosen check, a payment entered on a line, and
     ''' no more payer payments than the check has left.
     ''' </summary>
     Private Function ValidatePayments() As Boolean
@@ -328,12 +328,12 @@ Partial Public Class PayClaims
     End Function
 
     ''' <summary>
-    ''' True for a line (not a totals row) with a payment, write-off, patient share or patient payment.
+    ''' True for a line (not a totals row) with a payer payment or a patient payment on it. Other
+    ''' lines are left alone, though opening the claim fills in their write-offs.
     ''' </summary>
     Private Function LineHasPayment(ByVal fg As C1FlexGrid, ByVal Row As Integer) As Boolean
         If fg.Rows(Row).IsNode Then Return False
-        If CDec(fg(Row, "PayorPayment")) <> 0 Or CDec(fg(Row, "PatientCopay")) <> 0 Or CDec(fg(Row, "PatientCoInsurance")) <> 0 _
-            Or CDec(fg(Row, "PatientDeduct")) <> 0 Or CDec(fg(Row, "Writeoff")) <> 0 Then Return True
+        If CDec(fg(Row, "PayorPayment")) <> 0 Then Return True
         If fg(Row, "PaymentDetails") IsNot Nothing Then
             If CType(fg(Row, "PaymentDetails"), StructPaymentDetails).PatientPayment_Amount > 0 Then Return True
         End If

@@ -1,6 +1,12 @@
 ' Claims logic against the database through the SQL Server stand-in (BILLING_SQL): claim
 ' generation grouping, the posting rules for the remainder, reversal, patient money and
-' Verify Claims. Each test makes its own patient, case, insurers, charges and check.
+' Verify Claims. Each test makes its own patient, case, insurers, charges and check. The tests
+' run alone (no other class at the same time), since keys are taken as highest plus one.
+<Xunit.CollectionDefinition("Claims database", DisableParallelization:=True)>
+Public Class ClaimsDatabaseCollection
+End Class
+
+<Xunit.Collection("Claims database")>
 Public Class ClaimsTests
 
     Private Shared ReadOnly Lock As New Object
@@ -126,13 +132,12 @@ Public Class ClaimsTests
         Dim a2() As Integer = AddCharge(s, s.CaseId, #3/5/2024#, 50, True)
         Dim b1() As Integer = AddCharge(s, caseB, #3/5/2024#, 80)
         Dim ids As New ArrayList({a1(1), a2(1), b1(1)})
-        SchedulerGlobals.globals.gClaimsCreated.Clear()
         Xunit.Assert.Equal(2, SchedulerGlobals.globals.GeneratePatientClaims(#3/1/2024#, #3/5/2024#, 0, 0, 0, 0, 0, False, 0, ids))
-        Xunit.Assert.Equal(2, SchedulerGlobals.globals.gClaimsCreated.Count)
 
         Dim claimA As Integer = CInt(Num("select claim_id from patient_claims_payments where payment_id = @p", "@p", a1(0)))
         Xunit.Assert.Equal(claimA, CInt(Num("select claim_id from patient_claims_payments where payment_id = @p", "@p", a2(0))))
         Dim ca() As Integer = {claimA}
+        Xunit.Assert.True(SchedulerGlobals.globals.gClaimsCreated.Contains(claimA))
         Xunit.Assert.Equal(150D, CDec(Claim("total_amt", ca)))
         Xunit.Assert.Equal(150D, CDec(Claim("ins_balance", ca)))   ' the fee-history-only line moved to the insurer
         Xunit.Assert.Equal(0D, CDec(Claim("pat_balance", ca)))

@@ -37,7 +37,7 @@ Namespace Melralin.Solutions.chirowrite.patient
         Private Sub Search()
             lstPatients.Items.Clear()
             Dim dr As SqlDataReader = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text,
-                "select patient_id, last_name, first_name, birth_dt from patient where last_name like @name or first_name like @name order by last_name, first_name",
+                "select patient_id, last_name, first_name, date_of_birth as birth_dt from patient where lower(last_name) like lower(@name) or lower(first_name) like lower(@name) order by last_name, first_name",
                 New SqlParameter("@name", txtName.Text.Trim() & "%"))
             Do While dr.Read()
                 Dim item As ListViewItem = lstPatients.Items.Add(dr("patient_id").ToString())
@@ -70,8 +70,10 @@ Namespace Melralin.Solutions.chirowrite.patient
             Size = New Size(900, 500)
             Controls.Add(grid)
             Controls.Add(lblBalance)
-            Dim sql As String = "select b.payment_dt as service_date, d.cpt_code, d.description, c.units, c.total_amt as charge, " &
-                "c.total_amt - c.balance as paid, c.balance from patient_payment b join patient_payment_detail c on b.payment_id = c.payment_id " &
+            Dim sql As String = "select b.payment_dt as service_date, d.cpt_code, c.description, c.units, c.total_amt as charge, " &
+                "coalesce(c.ins_payments, 0) + coalesce(c.pat_payments, 0) as paid, c.ins_balance, c.pat_balance, " &
+                "coalesce(c.ins_balance, 0) + coalesce(c.pat_balance, 0) as balance, b.reversed " &
+                "from patient_payment b join patient_payment_detail c on b.payment_id = c.payment_id " &
                 "left join cpt_codes d on c.cpt_code_id = d.cpt_code_id where b.patient_id = @patient and (@case = 0 or b.case_id = @case) " &
                 "order by b.payment_dt, c.detail_id"
             Dim table As New DataTable()
@@ -80,9 +82,9 @@ Namespace Melralin.Solutions.chirowrite.patient
             grid.DataSource = table
             Dim balance As Decimal = 0
             For Each row As DataRow In table.Rows
-                balance += swglobals.decNullToZero(row("balance"))
+                If IsDBNull(row("reversed")) Then balance += swglobals.decNullToZero(row("balance"))
             Next
-            lblBalance.Text = "Balance: " & balance.ToString("c")
+            lblBalance.Text = "Balance: " & balance.ToString("#,##0.00")
         End Sub
     End Class
 End Namespace

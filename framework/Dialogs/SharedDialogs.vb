@@ -66,8 +66,11 @@ Namespace SchedulerShared
 
         ''' <summary>The EOB of the claim in gTempInteger1.</summary>
         Public Sub New(ByVal type As ReportType, ByVal PatientId As Integer, ByVal CaseId As Integer, ByVal parameters As Object, ByVal report As String)
-            Me.New(report, "select a.payment_dt as ""Date"", a.trans_code as ""Transaction"", a.trans_amt as ""Amount"", a.detail_id as ""Line"" " &
-                "from insurance_payment_distribution a where a.claim_id = @claim order by a.payment_dt, a.detail_id",
+            Me.New(report, "select a.distrib_dt as ""Date"", t.cpt_code as ""Code"", a.trans_code as ""Transaction"", a.transfer_to as ""Transfer To"", " &
+                "p.check_insurance_no as ""Check"", a.trans_amt as ""Amount"", a.description as ""Note"" from insurance_payment_distribution a " &
+                "left join patient_payment_detail d on a.detail_id = d.detail_id left join cpt_codes t on d.cpt_code_id = t.cpt_code_id " &
+                "left join insurance_payments p on a.insurance_payment_id = p.insurance_payment_id " &
+                "where a.claim_id = @claim order by a.distrib_dt, a.insurance_payment_distrib_id",
                 New SqlParameter("@claim", SchedulerGlobals.globals.gTempInteger1))
         End Sub
 
@@ -78,7 +81,7 @@ Namespace SchedulerShared
                        ByVal Rate1 As Double, ByVal Rate2 As Double, ByVal Amount4 As Decimal, ByVal ClaimIds As ArrayList, ByVal Filter As String)
             Me.New(SchedulerGlobals.globals.gSchedulerReports.GetC1Report(type),
                 "select a.claim_id as ""Claim"", p.last_name + ', ' + p.first_name as ""Patient"", i.name as ""Insurance"", " &
-                "a.claim_type as ""Type"", a.status as ""Status"", a.total_amt as ""Billed"", a.balance as ""Balance"" " &
+                "a.insurance_level as ""Level"", a.status as ""Status"", a.total_amt as ""Billed"", a.balance as ""Balance"" " &
                 "from patient_claims a join patient p on a.patient_id = p.patient_id left join insurance i on a.insurance_id = i.insurance_id " &
                 "where a.claim_id in (" & String.Join(",", ClaimIds.ToArray().Select(Function(id) CInt(id).ToString()).ToArray()) & ") order by 2")
         End Sub

@@ -5,7 +5,7 @@ Namespace EDI_835_Parser
 
         ''' <summary>
         ''' Writes a PDF listing the checks, claims, service lines and adjustments of the parsed file
-        ''' into the temp folder as the file's name with .pdf, opens it when openReport is True, and
+        ''' into the temp folder as the file's name with .pdf, shows it when openReport is True, and
         ''' returns its path.
         ''' </summary>
         Public Function GeneratePDFReport(ByVal fileName As String, ByVal openReport As Boolean) As String
@@ -43,9 +43,18 @@ Namespace EDI_835_Parser
             Next
             Dim pdfPath As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileNameWithoutExtension(fileName) & ".pdf")
             pdf.Save(pdfPath)
-            If openReport Then Process.Start(pdfPath)
+            If openReport Then ShowPdf(pdfPath)
             Return pdfPath
         End Function
+
+        ''' <summary>Shows the PDF in a window of its own (no outside PDF program is needed).</summary>
+        Private Shared Sub ShowPdf(ByVal pdfPath As String)
+            Dim viewer As New AxVSPDFViewerX.AxVSPDFViewer With {.Dock = DockStyle.Fill}
+            Dim frm As New Form With {.Text = IO.Path.GetFileName(pdfPath), .Size = New Size(900, 700), .StartPosition = FormStartPosition.CenterScreen}
+            frm.Controls.Add(viewer)
+            viewer.Load(pdfPath)
+            frm.Show()
+        End Sub
 
         Private Function AdjustmentText(ByVal checkNo As String, ByVal claimSno As String, ByVal lineItemSno As String) As String
             Dim s As String = ""

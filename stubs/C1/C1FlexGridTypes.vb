@@ -458,7 +458,7 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Row height in pixels; unset, it follows the font.</summary>
         Public Property DefaultSize As Integer
             Get
-                Return If(_defaultSize < 0, _grid.Font.Height + 6, _defaultSize)
+                Return If(_defaultSize < 0, _grid.Font.Height + 3, _defaultSize)
             End Get
             Set(value As Integer)
                 _defaultSize = value

@@ -1,7 +1,8 @@
 ' Stands in for ComponentOne's C1.Win.C1Preview.C1PrintPreviewDialog: the standard PrintPreviewDialog,
 ' plus the viewer options the forms switch off (the standard dialog has none of those panels and
-' tools, so the options are only kept). Mono's standard preview needs an installed printer; without
-' one the pages are drawn here into page images and shown instead. Own code, written from the callers.
+' tools, so the options are only kept). Mono's standard preview needs an installed printer and draws
+' landscape pages upright, so under Mono the pages are drawn here into page images and shown instead.
+' Own code, written from the callers in src/.
 Namespace C1.Win.C1Preview
 
     Public Class C1PrintPreviewDialog
@@ -22,7 +23,7 @@ Namespace C1.Win.C1Preview
             End Get
             Set(value As PrintDocument)
                 _doc = value
-                If value Is Nothing OrElse value.PrinterSettings.IsValid Then MyBase.Document = value
+                If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.Document = value
             End Set
         End Property
 
@@ -36,7 +37,7 @@ Namespace C1.Win.C1Preview
                                                    .WrapContents = False, .BackColor = SystemColors.AppWorkspace}
             For Each img As Image In DrawPages(_doc)
                 pages.Controls.Add(New PictureBox With {.Image = img, .SizeMode = PictureBoxSizeMode.Zoom, .BackColor = Color.White,
-                                                        .Size = New Size(img.Width * 9 \ 10, img.Height * 9 \ 10), .Margin = New Padding(20, 10, 10, 10)})
+                                                        .Size = New Size(img.Width * 4 \ 5, img.Height * 4 \ 5), .Margin = New Padding(20, 10, 10, 10)})
             Next
             Dim bar As New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden}
             bar.Items.Add("Print", Nothing, Sub() PrintDocumentNow())
