@@ -449,12 +449,12 @@ Public Class BillingResponseViewer
             If Not processed_Location = Nothing Then
                 If ValidateForApplication() = True Then
                     ' If the file is already recorded, file_id stays 0 and edi_file_id holds the
-                    ' existing key instead.
+                    ' existing key instead, so the checks take edi_file_id.
                     InsertEDIFileToTable(file_id)
                     For Each row As Row In Me.fgPayors.Rows
                         If row.Index > 0 AndAlso row.Item("Process") = True Then
                             If row.Item("Filed") = "N" Then
-                                InsertEDICheckToTable(row.Item("Check Number"), row.Item("Filed"), file_id, check_id)
+                                InsertEDICheckToTable(row.Item("Check Number"), row.Item("Filed"), edi_file_id, check_id)
                                 ' insurance_id is reused here to hold the new
                                 ' insurance_payment_id, not an insurance key; 0 means the insert
                                 ' failed.

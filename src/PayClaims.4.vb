@@ -262,9 +262,9 @@ Partial Public Class PayClaims
                    PaymentDetails.ReasonCode2 = "45"
                End If
            End If
-           ' InsurancePaymentDate is indexed in step with cmbPayment's items, so a payment must
-           ' be selected.
-           PaymentDetails.AdjudicationDate = CDate(InsurancePaymentDate(cmbPayment.SelectedIndex))
+           ' InsurancePaymentDate is indexed in step with cmbPayment's items; with no payment
+           ' selected the date is left for the dialog.
+           If cmbPayment.SelectedIndex >= 0 Then PaymentDetails.AdjudicationDate = CDate(InsurancePaymentDate(cmbPayment.SelectedIndex))
            ' The defaults are stored in the cell before the dialog opens, so a later click keeps
            ' them. If Amount1 stayed 0 (no positive balance), the defaults are rebuilt on every
            ' click.

@@ -22,6 +22,8 @@ Namespace Melralin.Solutions.swfrmStandard
             pnlStandard = New Panel()
             swButtonClose = New swButtonGeneric()
             SuspendLayout()
+            ' The screens were laid out with this font (their AutoScaleDimensions are 9 x 18).
+            Font = New Font("Microsoft Sans Serif", 11.0!)
             pnlStandard.Dock = DockStyle.Left
             pnlStandard.Width = 80
             pnlStandard.BackColor = SystemColors.ControlDark
