@@ -9,6 +9,10 @@ Module Program
         swglobals.gnEmployeeId = My.Settings.EmployeeId
         swglobals.gTimeOffset = My.Settings.TimeOffset
         swglobals.gCMS1500ExportPath = My.Settings.CMS1500ExportPath
+        SchedulerGlobals.globals.gRemaindersLessThanAmt = My.Settings.RemaindersLessThanAmt
+        SchedulerGlobals.globals.gRemaindersLessThanAction = My.Settings.RemaindersLessThanAction
+        SchedulerGlobals.globals.gRemaindersGreaterThanAmt = My.Settings.RemaindersGreaterThanAmt
+        SchedulerGlobals.globals.gRemaindersGreaterThanAction = My.Settings.RemaindersGreaterThanAction
         For Each conn As SqlClient.SqlConnection In {swglobals.gDBConnection1, swglobals.gDBConnection2, swglobals.gDBConnection3}
             conn.ConnectionString = My.Settings.ConnectionString
             conn.Open()

@@ -40,6 +40,34 @@ Namespace My
                 Return CStr(Me("CMS1500ExportPath"))
             End Get
         End Property
+
+        <ApplicationScopedSetting(), DefaultSettingValue("5.00")>
+        Public ReadOnly Property RemaindersLessThanAmt() As Decimal
+            Get
+                Return CDec(Me("RemaindersLessThanAmt"))
+            End Get
+        End Property
+
+        <ApplicationScopedSetting(), DefaultSettingValue("Writeoff")>
+        Public ReadOnly Property RemaindersLessThanAction() As String
+            Get
+                Return CStr(Me("RemaindersLessThanAction"))
+            End Get
+        End Property
+
+        <ApplicationScopedSetting(), DefaultSettingValue("5.00")>
+        Public ReadOnly Property RemaindersGreaterThanAmt() As Decimal
+            Get
+                Return CDec(Me("RemaindersGreaterThanAmt"))
+            End Get
+        End Property
+
+        <ApplicationScopedSetting(), DefaultSettingValue("Next Insurance(if available)/Othewise Patient")>
+        Public ReadOnly Property RemaindersGreaterThanAction() As String
+            Get
+                Return CStr(Me("RemaindersGreaterThanAction"))
+            End Get
+        End Property
     End Class
 
     <HideModuleName()>
