@@ -127,7 +127,7 @@ Public Class Edi270Generator
         ISA15 = "P"
         ISA16 = ":"
         ' GS
-        GS01 = "HB"
+        GS01 = "HS"
         GS02 = application_sender_code
         GS03 = "CMS"
         GS04 = dateNow
@@ -136,7 +136,7 @@ Public Class Edi270Generator
         GS07 = "X"
         GS08 = "00410"
         ' ST
-        ST01 = "271"
+        ST01 = "270"
         ST02 = interchange_control_number
         ' The loop runs while the length is at most 3, so the result has at least four digits: "1"
         ' becomes "0001".

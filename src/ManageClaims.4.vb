@@ -226,9 +226,9 @@ Partial Public Class ManageClaims
                     If DidSameDateError Then
                         Exit For
                     End If
-                    If InsurancePaymentDistribList = "" Then
+                    If rw.Selected And InsurancePaymentDistribList = "" Then
                         InsurancePaymentDistribList = rw("InsurancePaymentDistribId").ToString
-                    Else
+                    ElseIf rw.Selected Then
                         InsurancePaymentDistribList += ", " + rw("InsurancePaymentDistribId").ToString
                     End If
 
@@ -240,6 +240,7 @@ Partial Public Class ManageClaims
             MessageBox.Show("All transaction items performed on the same date must be reversed at the same time.", "Reverse Transactions", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
+        If InsurancePaymentDistribList = "" Then Exit Sub
 
         ' Distinct payment and detail pairs are read before the reversal runs, so each affected
         ' line item can be validated afterwards.

@@ -11,8 +11,12 @@ Public Class RegenerateSubmissions
         Size = New Size(900, 640)
         Dim claims As New DataGridView With {.Dock = DockStyle.Top, .Height = 280, .ReadOnly = True, .AllowUserToAddRows = False}
         Dim fileText As New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ScrollBars = ScrollBars.Both, .ReadOnly = True, .WordWrap = False, .Font = New Font(FontFamily.GenericMonospace, 9)}
+        Dim btnClose As New Button With {.Dock = DockStyle.Bottom, .Text = "Close", .DialogResult = DialogResult.Cancel}
         Controls.Add(fileText)
         Controls.Add(claims)
+        Controls.Add(btnClose)
+        CancelButton = btnClose
+        ActiveControl = claims
         Dim table As New DataTable()
         table.Load(dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text,
             "select c.claim_id, p.last_name + ', ' + p.first_name as patient, c.total_amt, c.balance, c.status " &

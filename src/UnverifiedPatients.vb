@@ -105,19 +105,13 @@ Public Class UnverifiedPatients
         Return returnFlag
     End Function
     Private Sub UpdateVerificationStatus()
-        Dim r As C1.Win.C1FlexGrid.Row
         Dim query As String
-        Dim nCtr As Integer = 0
 
-        ' Row 0 is the header, so the update starts at the first data row and covers every row now
-        ' in the grid.
-        For Each r In fgPatientList.Rows
-            If nCtr <> 0 Then
-                query = "UPDATE cases SET ins1_verification_status ='Under Verification' WHERE case_id = " & r("case_id").ToString _
-                        & " AND patient_id = " & r("patient_id").ToString
-                dbHelper.ExecuteNonQuery(gDBConnection1, CommandType.Text, query)
-            End If
-            nCtr = 1
+        ' Marks the cases selected for the inquiry (SetDataStruct), not every row now in the grid.
+        For nCtr As Integer = 0 To _patientCaseData.CaseId.Count - 1
+            query = "UPDATE cases SET ins1_verification_status ='Under Verification' WHERE case_id = " & _patientCaseData.CaseId(nCtr).ToString _
+                    & " AND patient_id = " & _patientCaseData.PatientId(nCtr).ToString
+            dbHelper.ExecuteNonQuery(gDBConnection1, CommandType.Text, query)
         Next
     End Sub
 

@@ -18,7 +18,7 @@ Namespace SchedulerGlobals
         ''' "Patient" (moved to the patient), "Writeoff" / "Writeoff+deductible" (written off, the second
         ''' with the deductible), the next insurer's name (optionally "name + deductible"): that payer
         ''' becomes responsible for the remainder (taken back from the patient's share when the insurer
-        ''' holds less) and is put in the claim's next slot, the claim moving to it when
+        ''' holds less) and, when there is a remainder, is put in the claim's next slot, the claim moving to it when
         ''' UpdatePatientBalances/UpdateClaimBalances run; anything else ("Current Payor", "Ignore",
         ''' "BULKCURR", "") leaves it with the current payer. PaymentType "Patient" posts the payment as
         ''' the patient's. PaymentDetails.PatientPayment_Amount posts a patient payment too, taken from
@@ -74,7 +74,8 @@ Namespace SchedulerGlobals
                             nextId = ToInt(Scalar(cn, tx, "select c." & If(level = "P", "insurance_id2", "insurance_id3") & " from patient_payment p, cases c " &
                                                   " where p.payment_id = @p and c.patient_id = p.patient_id and c.case_id = p.case_id", "@p", PaymentId))
                         End If
-                        If nextId <= 0 Or level = "T" Then
+                        ' With nothing handed on, the next payer is not put on the claim.
+                        If nextId <= 0 Or level = "T" Or Math.Max(RemainderAmt, 0) + If(plusDeduct, Math.Max(DeductibleAmt, 0), 0) <= 0 Then
                             kind = PartyKind.None
                         Else
                             nextName = ToStr(Scalar(cn, tx, "select name from insurance where insurance_id = @i", "@i", nextId))

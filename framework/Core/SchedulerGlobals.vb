@@ -45,7 +45,11 @@ Namespace SchedulerGlobals
             If page.IsDisposed OrElse tabs Is Nothing Then Return
             Dim index As Integer = tabs.TabPages.IndexOf(page)
             If tabs.SelectedIndex = index AndAlso tabs.TabPages.Count > 1 Then tabs.SelectedIndex = If(index > 0, index - 1, 1)
+            ' Under Mono, focusing an emptied tab control throws, so it is hidden while its last page goes.
+            Dim last As Boolean = tabs.TabPages.Count = 1
+            If last Then tabs.Visible = False
             tabs.TabPages.Remove(page)
+            If last Then tabs.Visible = True
             page.Dispose()
         End Sub
     End Module

@@ -24,6 +24,7 @@ Namespace Melralin.Solutions.chirowrite.patient
         Public Sub New(ByVal mode As Integer)
             Text = "Patient Search"
             ClientSize = New Size(484, 354)
+            StartPosition = FormStartPosition.CenterParent
             lstPatients.Columns.Add("Id", 60)
             lstPatients.Columns.Add("Patient", 250)
             lstPatients.Columns.Add("Birth Date", 120)

@@ -62,6 +62,7 @@ Namespace SchedulerShared
         Private ReadOnly document As New PrintDocument()
         Private ReadOnly table As New DataTable()
         Private ReadOnly title As String
+        Private subtitle As String = ""
         Private printedRow As Integer
 
         ''' <summary>The EOB of the claim in gTempInteger1.</summary>
@@ -72,6 +73,17 @@ Namespace SchedulerShared
                 "left join insurance_payments p on a.insurance_payment_id = p.insurance_payment_id " &
                 "where a.claim_id = @claim order by a.distrib_dt, a.insurance_payment_distrib_id",
                 New SqlParameter("@claim", SchedulerGlobals.globals.gTempInteger1))
+            Dim dr As SqlDataReader = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text,
+                "select p.last_name + ', ' + p.first_name as patient, c.patient_id, c.patient_claim_no, c.insurance_level, i.name, c.from_dt, c.to_dt, c.total_amt, c.balance " &
+                "from patient_claims c join patient p on c.patient_id = p.patient_id left join insurance i on c.insurance_id = i.insurance_id where c.claim_id = @claim",
+                New SqlParameter("@claim", SchedulerGlobals.globals.gTempInteger1))
+            If dr.Read() Then
+                subtitle = swglobals.sNullToEmpty(dr("patient")) & "   Claim " &
+                    SchedulerGlobals.globals.FormatClaimNumberByLevel(swglobals.intNullToEmpty(dr("patient_id")), swglobals.intNullToEmpty(dr("patient_claim_no")), 1, swglobals.sNullToEmpty(dr("insurance_level"))) &
+                    "   " & swglobals.sNullToEmpty(dr("name")) & "   " & swglobals.dtNullToEmpty(dr("from_dt")).ToString("MM/dd/yyyy") & " - " & swglobals.dtNullToEmpty(dr("to_dt")).ToString("MM/dd/yyyy") &
+                    "   Billed " & swglobals.decNullToZero(dr("total_amt")).ToString("N2") & "   Balance " & swglobals.decNullToZero(dr("balance")).ToString("N2")
+            End If
+            dr.Close()
         End Sub
 
         ''' <summary>The e-billing summary of the claims in ClaimIds.</summary>
@@ -91,10 +103,48 @@ Namespace SchedulerShared
             Text = reportTitle
             Size = New Size(900, 700)
             Controls.Add(preview)
+            Dim btnClose As New Button With {.Dock = DockStyle.Bottom, .Text = "Close", .DialogResult = DialogResult.Cancel}
+            Controls.Add(btnClose)
+            CancelButton = btnClose
+            Dim bar As New ToolStrip()
+            bar.Items.Add("Print", Nothing, AddressOf PrintReport)
+            Controls.Add(bar)
             table.Load(dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, sql, params))
             AddHandler document.BeginPrint, Sub() printedRow = 0
             AddHandler document.PrintPage, AddressOf PrintPage
             preview.Document = document
+        End Sub
+
+        ''' <summary>Prints to the default printer. The pages are drawn as images first (1/100 inch a pixel):
+        ''' Mono's printer places text at the wrong scale.</summary>
+        Private Sub PrintReport()
+            Dim pages As New List(Of Bitmap)
+            Dim paper As New Rectangle(0, 0, 850, 1100)
+            Dim args As PrintPageEventArgs
+            printedRow = 0
+            Do
+                Dim bmp As New Bitmap(paper.Width, paper.Height)
+                bmp.SetResolution(100, 100)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    args = New PrintPageEventArgs(g, New Rectangle(75, 75, 700, 950), paper, Nothing)
+                    PrintPage(Me, args)
+                End Using
+                pages.Add(bmp)
+            Loop While args.HasMorePages
+            Dim n As Integer = 0
+            Using pd As New PrintDocument With {.DocumentName = title}
+                AddHandler pd.PrintPage, Sub(s, e)
+                                             e.Graphics.DrawImage(pages(n), paper)
+                                             n += 1
+                                             e.HasMorePages = n < pages.Count
+                                         End Sub
+                Try
+                    pd.Print()
+                Catch ex As InvalidPrinterException
+                    MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End Try
+            End Using
         End Sub
 
         Private Sub PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
@@ -103,6 +153,10 @@ Namespace SchedulerShared
             Dim width As Single = e.MarginBounds.Width / Math.Max(1, table.Columns.Count)
             e.Graphics.DrawString(title, New Font("Arial", 14, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left, y)
             y += 30
+            If subtitle <> "" Then
+                e.Graphics.DrawString(subtitle, font, Brushes.Black, e.MarginBounds.Left, y)
+                y += 24
+            End If
             For c As Integer = 0 To table.Columns.Count - 1
                 e.Graphics.DrawString(table.Columns(c).ColumnName, New Font(font, FontStyle.Bold), Brushes.Black, e.MarginBounds.Left + c * width, y)
             Next
@@ -111,7 +165,11 @@ Namespace SchedulerShared
                 For c As Integer = 0 To table.Columns.Count - 1
                     Dim value As Object = table.Rows(printedRow)(c)
                     Dim text As String = If(TypeOf value Is Decimal, CDec(value).ToString("c"), If(TypeOf value Is Date, CDate(value).ToString("MM/dd/yyyy"), value.ToString()))
-                    e.Graphics.DrawString(text, font, Brushes.Black, New RectangleF(e.MarginBounds.Left + c * width, y, width, 18))
+                    ' Cut to the column; Mono's printer drops text drawn into a layout rectangle.
+                    Do While text.Length > 0 AndAlso e.Graphics.MeasureString(text, font).Width > width - 4
+                        text = text.Substring(0, text.Length - 1)
+                    Loop
+                    e.Graphics.DrawString(text, font, Brushes.Black, e.MarginBounds.Left + c * width, y)
                 Next
                 y += 18
                 printedRow += 1

@@ -1,7 +1,7 @@
 ' Stands in for ComponentOne's C1.Win.C1Preview.C1PrintPreviewDialog: the standard PrintPreviewDialog,
 ' plus the viewer options the forms switch off (the standard dialog has none of those panels and
 ' tools, so the options are only kept). Mono's standard preview needs an installed printer and draws
-' landscape pages upright, so under Mono the pages are drawn here into page images and shown instead.
+' landscape pages upright, so under Mono the pages are drawn here into page images, shown and printed instead.
 ' Own code, written from the callers in src/.
 Namespace C1.Win.C1Preview
 
@@ -9,6 +9,7 @@ Namespace C1.Win.C1Preview
         Inherits PrintPreviewDialog
 
         Private _doc As PrintDocument
+        Private _images As List(Of Image)
 
         Public Sub New()
             Size = New Size(1000, 750)
@@ -35,7 +36,8 @@ Namespace C1.Win.C1Preview
             Next
             Dim pages As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown,
                                                    .WrapContents = False, .BackColor = SystemColors.AppWorkspace}
-            For Each img As Image In DrawPages(_doc)
+            _images = DrawPages(_doc)
+            For Each img As Image In _images
                 pages.Controls.Add(New PictureBox With {.Image = img, .SizeMode = PictureBoxSizeMode.Zoom, .BackColor = Color.White,
                                                         .Size = New Size(img.Width * 4 \ 5, img.Height * 4 \ 5), .Margin = New Padding(20, 10, 10, 10)})
             Next
@@ -49,7 +51,20 @@ Namespace C1.Win.C1Preview
 
         Private Sub PrintDocumentNow()
             Try
-                _doc.Print()
+                If _images Is Nothing Then
+                    _doc.Print()
+                    Return
+                End If
+                ' Mono's printer graphics drops text drawn in a layout rectangle, so the page images shown are printed.
+                Dim n As Integer = 0
+                Using pd As New PrintDocument With {.DocumentName = _doc.DocumentName, .DefaultPageSettings = _doc.DefaultPageSettings}
+                    AddHandler pd.PrintPage, Sub(s, e)
+                                                 e.Graphics.DrawImage(_images(n), New Rectangle(Point.Empty, _images(n).Size))
+                                                 n += 1
+                                                 e.HasMorePages = n < _images.Count
+                                             End Sub
+                    pd.Print()
+                End Using
             Catch ex As InvalidPrinterException
                 MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try

@@ -13,7 +13,7 @@ Namespace AxVSPDFViewerX
 
         Private ReadOnly _label As New Label With {.Dock = DockStyle.Top, .Height = 22, .TextAlign = ContentAlignment.MiddleLeft}
         Private ReadOnly _scroll As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = Color.DimGray}
-        Private ReadOnly _canvas As New Panel With {.BackColor = Color.DimGray}
+        Private ReadOnly _canvas As New Canvas With {.BackColor = Color.DimGray}
         Private _fileName As String = ""
         Private _pages As New List(Of PdfPageText)
         Private _zoom As Integer = 100
@@ -25,6 +25,8 @@ Namespace AxVSPDFViewerX
             Controls.Add(_scroll)
             Controls.Add(_label)
             AddHandler _canvas.Paint, AddressOf PaintPages
+            AddHandler _scroll.Scroll, Sub() _canvas.Invalidate()
+            AddHandler _scroll.MouseWheel, Sub() _canvas.Invalidate()
             Clear()
         End Sub
 
@@ -103,6 +105,8 @@ Namespace AxVSPDFViewerX
         End Sub
 
         Private Sub PaintPages(ByVal sender As Object, ByVal e As PaintEventArgs)
+            ' Mono keeps the clip in pixels when the unit changes, so the whole canvas is drawn.
+            e.Graphics.ResetClip()
             e.Graphics.PageUnit = GraphicsUnit.Point
             e.Graphics.ScaleTransform(_zoom / 100.0F, _zoom / 100.0F)
             Dim y As Single = 10
@@ -120,6 +124,14 @@ Namespace AxVSPDFViewerX
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             ResumeLayout()
         End Sub
+
+        ' Double-buffered, so a scrolled or uncovered part is painted whole.
+        Private Class Canvas
+            Inherits Panel
+            Public Sub New()
+                DoubleBuffered = True
+            End Sub
+        End Class
     End Class
 
     ''' <summary>The text of one PDF page: each shown string with its place and size, in points.</summary>
