@@ -5,6 +5,8 @@ Module Program
     <STAThread()>
     Sub Main()
         Application.EnableVisualStyles()
+        ' As .NET's own exception dialog does, an error in a screen is shown and the program goes on.
+        AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         swglobals.gApplicationExeDirectory = Application.StartupPath
         swglobals.gnEmployeeId = My.Settings.EmployeeId
         swglobals.gTimeOffset = My.Settings.TimeOffset

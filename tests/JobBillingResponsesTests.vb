@@ -101,6 +101,7 @@ Public Class JobBillingResponsesTests
         f.Close()
         Assert.False(IO.File.Exists(IO.Path.Combine(Setting("electronic_response_path"), d(1))))
         Assert.True(IO.File.Exists(IO.Path.Combine(Setting("processed_edi835_path"), d(1))))
+        IO.File.Delete(IO.Path.Combine(Setting("processed_edi835_path"), d(1)))
     End Sub
 
     <Fact>

@@ -57,6 +57,7 @@ Public Class JobEligibilityInquiryTests
         Assert.Contains("~NM1*PR*2******PI*VP777~", edi)
         Assert.Contains("~NM1*IL*1*Chosen*Ann****MI*POL270A~", edi)
         Assert.DoesNotContain("Other", edi)
+        IO.File.Delete(IO.Path.Combine(path, name))
     End Sub
 
     <Fact>

@@ -41,6 +41,7 @@ Public Class JobEligibilityResponsesTests
         f.Close()
         Assert.False(IO.File.Exists(IO.Path.Combine(Setting("edi270_processed_path"), name)))
         Assert.True(IO.File.Exists(IO.Path.Combine(Setting("edi_processed271"), name)))
+        IO.File.Delete(IO.Path.Combine(Setting("edi_processed271"), name))
     End Sub
 
     <Fact>
