@@ -32,7 +32,7 @@ start_postgres() {
   for i in $(seq 30); do pg_isready -q && break; sleep 1; done
   su postgres -c "psql -tc \"select 1 from pg_roles where rolname='root'\"" | grep -q 1 ||
     su postgres -c "psql -qc 'create role root superuser login'"
-  [ "$2" = fresh ] && dropdb --if-exists "$db"
+  [ "$2" = fresh ] && dropdb --if-exists --force "$db"
   if ! psql -lqt | cut -d'|' -f1 | grep -qw "$db"; then
     createdb "$db"
     psql -q -v ON_ERROR_STOP=1 -d "$db" -f "$ROOT/db/schema.sql" >/dev/null
