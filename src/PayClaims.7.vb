@@ -53,38 +53,34 @@ Partial Public Class PayClaims
         End If
         Dim thisRow As Row
         Dim sSql As String
+        Dim sWhere As String
         Dim dr As SqlDataReader
         CurrentTransClaimId = ClaimId
         CurrentTransPaymentId = PaymentId
         CurrentTransDetailId = DetailId
         fgTransactions.Rows.RemoveRange(1, fgTransactions.Rows.Count - 1)
         fgTransactions.AllowMerging = AllowMergingEnum.FixedOnly
-        sSql = "select 'T', distrib_dt, trans_code, transfer_to, trans_amt, name ins_name, first_name, last_name, a.description,insurance_payment_distrib_id, check_insurance_no "
-        sSql += " from insurance_payment_distribution a, insurance_payments b, insurance c, employees d "
-        sSql += " where a.claim_id = " & ClaimId.ToString
+        ' Both selects of postings take the same filter.
+        sWhere = " where a.claim_id = @ClaimId"
         If PaymentId > Nothing Then
-            sSql += " and a.payment_id = " & PaymentId.ToString
+            sWhere += " and a.payment_id = @PaymentId"
         End If
         If DetailId > Nothing Then
-            sSql += " and a.detail_id = " & DetailId.ToString
+            sWhere += " and a.detail_id = @DetailId"
         End If
+        sSql = "select 'T', distrib_dt, trans_code, transfer_to, trans_amt, name ins_name, first_name, last_name, a.description,insurance_payment_distrib_id, check_insurance_no "
+        sSql += " from insurance_payment_distribution a, insurance_payments b, insurance c, employees d " & sWhere
         sSql += " and a.insurance_payment_id = b.insurance_payment_id and b.insurance_id = c.insurance_id and a.create_employee_id = d.employee_id "
         sSql += " union all  select 'T',distrib_dt, trans_code, transfer_to, trans_amt, '', first_name, last_name, a.description,insurance_payment_distrib_id,null "
-        sSql += " from insurance_payment_distribution a, employees d "
-        sSql += " where a.claim_id = " & ClaimId.ToString
-        If PaymentId > Nothing Then
-            sSql += " and a.payment_id = " & PaymentId.ToString
-        End If
-        If DetailId > Nothing Then
-            sSql += " and a.detail_id = " & DetailId.ToString
-        End If
+        sSql += " from insurance_payment_distribution a, employees d " & sWhere
         sSql += " and a.insurance_payment_id = 0 and a.create_employee_id = d.employee_id "
         If DetailId <= 0 Then
-            sSql += " union all select 'E', create_dt, description, null, null, null, null, null, null, null,null from patient_claims_errors where claim_id = " & ClaimId.ToString
-            sSql += " union all select 'S', create_dt, status, null, null, null, null, null, null, null,null from patient_claims_status where claim_id = " & ClaimId.ToString
+            sSql += " union all select 'E', create_dt, description, null, null, null, null, null, null, null,null from patient_claims_errors where claim_id = @ClaimId"
+            sSql += " union all select 'S', create_dt, status, null, null, null, null, null, null, null,null from patient_claims_status where claim_id = @ClaimId"
         End If
         sSql += " order by distrib_dt,insurance_payment_distrib_id "
-        dr = dbHelper.ExecuteReader(gDBConnection2, CommandType.Text, sSql)
+        dr = dbHelper.ExecuteReader(gDBConnection2, CommandType.Text, sSql, New SqlParameter("@ClaimId", ClaimId),
+                                    New SqlParameter("@PaymentId", PaymentId), New SqlParameter("@DetailId", DetailId))
         While dr.Read()
             thisRow = fgTransactions.Rows.Add()
             If sNullToEmpty(dr(0)) = "T" Then

@@ -68,16 +68,11 @@ Namespace SchedulerGlobals
                     Next
 
                     Dim made As New List(Of Integer)
-                    Dim tx As SqlClient.SqlTransaction = cn.BeginTransaction()
-                    Try
+                    InTransaction(cn, Sub(tx)
                         For Each g As List(Of DataRow) In groups.Values
                             made.Add(CreateClaim(cn, tx, g))
                         Next
-                        tx.Commit()
-                    Catch
-                        tx.Rollback()
-                        Throw
-                    End Try
+                    End Sub)
                     For Each id As Integer In made
                         gClaimsCreated.Add(id)
                     Next

@@ -20,18 +20,13 @@ Namespace SchedulerGlobals
                     done.Add(claimId)
                     Dim errs As List(Of String) = ClaimErrors(cn, claimId)
                     If errs Is Nothing Then Continue For
-                    Dim tx As SqlClient.SqlTransaction = cn.BeginTransaction()
-                    Try
+                    InTransaction(cn, Sub(tx)
                         Exec(cn, tx, "delete from patient_claims_errors where claim_id = @c", "@c", claimId)
                         For Each e As String In errs
                             Exec(cn, tx, "insert into patient_claims_errors (claim_id, description, create_dt) values (@c, @e, dbo.offsetdate(@off))", "@c", claimId, "@e", e, "@off", TimeOffset())
                         Next
                         Exec(cn, tx, "update patient_claims set errors = @e where claim_id = @c", "@e", If(errs.Count > 0, "Y", "N"), "@c", claimId)
-                        tx.Commit()
-                    Catch
-                        tx.Rollback()
-                        Throw
-                    End Try
+                    End Sub)
                     If errs.Count > 0 Then withErrors += 1
                 Next
             End Using

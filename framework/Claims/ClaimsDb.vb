@@ -20,6 +20,25 @@ Namespace SchedulerGlobals
             Return cmd
         End Function
 
+        ''' <summary>Runs work in one transaction on cn: committed when it returns, rolled back when it throws.</summary>
+        Friend Sub InTransaction(ByVal cn As SqlClient.SqlConnection, ByVal work As Action(Of SqlClient.SqlTransaction))
+            Dim tx As SqlClient.SqlTransaction = cn.BeginTransaction()
+            Try
+                work(tx)
+                tx.Commit()
+            Catch
+                tx.Rollback()
+                Throw
+            End Try
+        End Sub
+
+        ''' <summary>InTransaction on a connection of its own.</summary>
+        Friend Sub InTransaction(ByVal work As Action(Of SqlClient.SqlConnection, SqlClient.SqlTransaction))
+            Using cn As SqlClient.SqlConnection = OpenClaimsConnection()
+                InTransaction(cn, Sub(tx) work(cn, tx))
+            End Using
+        End Sub
+
         Friend Function Exec(ByVal cn As SqlClient.SqlConnection, ByVal tx As SqlClient.SqlTransaction, ByVal sql As String, ByVal ParamArray args() As Object) As Integer
             Using cmd As SqlClient.SqlCommand = NewCommand(cn, tx, sql, args)
                 Return cmd.ExecuteNonQuery()

@@ -10,22 +10,16 @@ Namespace SchedulerGlobals
         End Enum
 
         ''' <summary>
-        ''' Posts one line's adjudication against a check in one transaction. Amounts below 0 mean
-        ''' "not given". InsuranceLevel ("P"/"S"/"T", else CalcLevel 1..3, else the claim's) picks the
-        ''' payment code and the ins1_/ins2_ adjudication columns. The payer payment, the write-off
-        ''' (AdjustedAmt + WriteOffAmt, when PostWriteOff is not 0) and the deductible, co-insurance and
-        ''' copay (moved to the patient) are posted; then RemainderAmt goes to ResponsibleParty:
-        ''' "Patient" (moved to the patient), "Writeoff" / "Writeoff+deductible" (written off, the second
-        ''' with the deductible), the next insurer's name (optionally "name + deductible"): that payer
-        ''' becomes responsible for the remainder (taken back from the patient's share when the insurer
-        ''' holds less) and, when there is a remainder, is put in the claim's next slot, the claim moving to it when
-        ''' UpdatePatientBalances/UpdateClaimBalances run; anything else ("Current Payor", "Ignore",
-        ''' "BULKCURR", "") leaves it with the current payer. PaymentType "Patient" posts the payment as
-        ''' the patient's. PaymentDetails.PatientPayment_Amount posts a patient payment too, taken from
-        ''' the unused payment PatientPayment_DetailId when that is above 0. DetailId 0 or below spreads
-        ''' the amounts over the payment's billing lines in order. A positive AllowedAmt with CptCodeId is
-        ''' remembered in patient_claims_ins_splits for the next posting. Returns False when the claim or
-        ''' its lines are missing; a database failure rolls back and is thrown.
+        ''' Posts one line's adjudication against a check in one transaction; amounts below 0 are not
+        ''' given, and DetailId 0 or below spreads them over the payment's billing lines. The level
+        ''' (InsuranceLevel, else CalcLevel, else the claim's) picks the payment code and the ins1_/ins2_
+        ''' columns. Paid, write-off (AdjustedAmt + WriteOffAmt when PostWriteOff is not 0), deductible,
+        ''' co-insurance and copay are posted; RemainderAmt goes to ResponsibleParty: "Patient",
+        ''' "Writeoff" or a next insurer's name (put in the claim's next slot), the last two with
+        ''' "+ deductible" taking the deductible too; else it stays with the current payer. PaymentType
+        ''' "Patient" posts the payment as the patient's; PaymentDetails.PatientPayment_Amount adds a
+        ''' patient payment. A positive AllowedAmt is kept in patient_claims_ins_splits. False when the
+        ''' claim or its lines are missing.
         ''' </summary>
         Public Function InsurancePaymentTrans(ByVal InsuranceLevel As String, ByVal PostWriteOff As Integer, ByVal ClaimId As Integer, ByVal InsurancePaymentId As Integer,
                                               ByVal PaymentId As Integer, ByVal DetailId As Integer, ByVal PaymentDate As Date, ByVal AdjustedAmt As Decimal,
@@ -33,99 +27,91 @@ Namespace SchedulerGlobals
                                               ByVal RemainderAmt As Decimal, ByVal ResponsibleParty As String, ByVal PaymentDetails As StructPaymentDetails,
                                               ByVal NextInsuranceName As String, ByVal NextInsuranceId As String, ByVal Description As String, ByVal PaymentType As String,
                                               ByVal CptCode As String, ByVal CopayAmt As Decimal, ByVal CalcLevel As Integer, ByVal CptCodeId As Integer, ByVal AllowedAmt As Decimal) As Boolean
-            Using cn As SqlClient.SqlConnection = OpenClaimsConnection()
-                Dim tx As SqlClient.SqlTransaction = cn.BeginTransaction()
-                Try
-                    Dim claim As DataTable = Rows(cn, tx, "select patient_id, insurance_level, insurance_id, insurance_id2, insurance_id3 from patient_claims where claim_id = @c", "@c", ClaimId)
-                    Dim lines As DataTable
-                    If DetailId > 0 Then
-                        lines = Rows(cn, tx, "select detail_id, ins_balance, pat_balance from patient_payment_detail where detail_id = @d", "@d", DetailId)
+            Dim posted As Boolean = False
+            InTransaction(Sub(cn, tx)
+                Dim claim As DataTable = Rows(cn, tx, "select patient_id, insurance_level, insurance_id, insurance_id2, insurance_id3 from patient_claims where claim_id = @c", "@c", ClaimId)
+                Dim lines As DataTable
+                If DetailId > 0 Then
+                    lines = Rows(cn, tx, "select detail_id, ins_balance, pat_balance from patient_payment_detail where detail_id = @d", "@d", DetailId)
+                Else
+                    lines = Rows(cn, tx, "select d.detail_id, d.ins_balance, d.pat_balance from patient_payment_detail d, cpt_codes t " &
+                                 " where d.payment_id = @p and t.cpt_code_id = d.cpt_code_id and t.type = 'Billing' order by d.detail_id", "@p", PaymentId)
+                End If
+                If claim.Rows.Count = 0 Or lines.Rows.Count = 0 Then Return
+                Dim cr As DataRow = claim.Rows(0)
+                Dim level As String = LevelLetter(InsuranceLevel)
+                If level = "" Then level = LevelLetter(CalcLevel)
+                If level = "" Then level = LevelLetter(cr("insurance_level"))
+                If level = "" Then level = "P"
+                Dim patientPay As Boolean = String.Equals(If(PaymentType, "").Trim(), "Patient", StringComparison.OrdinalIgnoreCase)
+                Dim checkId As Integer = If(patientPay, 0, InsurancePaymentId)
+                If Description Is Nothing OrElse Description.Trim() = "" Then Description = If(CptCode, "")
+
+                ' Who takes the remainder.
+                Dim party As String = If(ResponsibleParty, "").Trim()
+                Dim plusDeduct As Boolean = party.ToLower().EndsWith("deductible") And party.Contains("+")
+                If plusDeduct Then party = party.Substring(0, party.LastIndexOf("+")).Trim()
+                Dim kind As PartyKind = PartyKind.NextInsurer
+                Select Case party.ToLower()
+                    Case "patient" : kind = PartyKind.Patient
+                    Case "writeoff" : kind = PartyKind.Writeoff
+                    Case "", "current payor", "current", "bulkcurr", "ignore" : kind = PartyKind.None
+                End Select
+                Dim nextName As String = ""
+                If kind = PartyKind.NextInsurer Then
+                    Dim nextId As Integer = CInt(Val(If(NextInsuranceId, "")))
+                    If nextId <= 0 And level <> "T" Then
+                        nextId = ToInt(Scalar(cn, tx, "select c." & If(level = "P", "insurance_id2", "insurance_id3") & " from patient_payment p, cases c " &
+                                              " where p.payment_id = @p and c.patient_id = p.patient_id and c.case_id = p.case_id", "@p", PaymentId))
+                    End If
+                    ' With nothing handed on, the next payer is not put on the claim.
+                    If nextId <= 0 Or level = "T" Or Math.Max(RemainderAmt, 0) + If(plusDeduct, Math.Max(DeductibleAmt, 0), 0) <= 0 Then
+                        kind = PartyKind.None
                     Else
-                        lines = Rows(cn, tx, "select d.detail_id, d.ins_balance, d.pat_balance from patient_payment_detail d, cpt_codes t " &
-                                     " where d.payment_id = @p and t.cpt_code_id = d.cpt_code_id and t.type = 'Billing' order by d.detail_id", "@p", PaymentId)
+                        nextName = ToStr(Scalar(cn, tx, "select name from insurance where insurance_id = @i", "@i", nextId))
+                        If nextName = "" Then nextName = If(NextInsuranceName <> "", NextInsuranceName, party)
+                        Exec(cn, tx, "update patient_claims set " & If(level = "P", "insurance_id2", "insurance_id3") & " = @i where claim_id = @c", "@i", nextId, "@c", ClaimId)
                     End If
-                    If claim.Rows.Count = 0 Or lines.Rows.Count = 0 Then
-                        tx.Rollback()
-                        Return False
-                    End If
-                    Dim cr As DataRow = claim.Rows(0)
-                    Dim level As String = LevelLetter(InsuranceLevel)
-                    If level = "" Then level = LevelLetter(CalcLevel)
-                    If level = "" Then level = LevelLetter(cr("insurance_level"))
-                    If level = "" Then level = "P"
-                    Dim patientPay As Boolean = String.Equals(If(PaymentType, "").Trim(), "Patient", StringComparison.OrdinalIgnoreCase)
-                    Dim checkId As Integer = If(patientPay, 0, InsurancePaymentId)
-                    If Description Is Nothing OrElse Description.Trim() = "" Then Description = If(CptCode, "")
+                End If
 
-                    ' Who takes the remainder.
-                    Dim party As String = If(ResponsibleParty, "").Trim()
-                    Dim plusDeduct As Boolean = party.ToLower().EndsWith("deductible") And party.Contains("+")
-                    If plusDeduct Then party = party.Substring(0, party.LastIndexOf("+")).Trim()
-                    Dim kind As PartyKind = PartyKind.NextInsurer
-                    Select Case party.ToLower()
-                        Case "patient" : kind = PartyKind.Patient
-                        Case "writeoff" : kind = PartyKind.Writeoff
-                        Case "", "current payor", "current", "bulkcurr", "ignore" : kind = PartyKind.None
-                    End Select
-                    Dim nextName As String = ""
-                    If kind = PartyKind.NextInsurer Then
-                        Dim nextId As Integer = CInt(Val(If(NextInsuranceId, "")))
-                        If nextId <= 0 And level <> "T" Then
-                            nextId = ToInt(Scalar(cn, tx, "select c." & If(level = "P", "insurance_id2", "insurance_id3") & " from patient_payment p, cases c " &
-                                                  " where p.payment_id = @p and c.patient_id = p.patient_id and c.case_id = p.case_id", "@p", PaymentId))
-                        End If
-                        ' With nothing handed on, the next payer is not put on the claim.
-                        If nextId <= 0 Or level = "T" Or Math.Max(RemainderAmt, 0) + If(plusDeduct, Math.Max(DeductibleAmt, 0), 0) <= 0 Then
-                            kind = PartyKind.None
-                        Else
-                            nextName = ToStr(Scalar(cn, tx, "select name from insurance where insurance_id = @i", "@i", nextId))
-                            If nextName = "" Then nextName = If(NextInsuranceName <> "", NextInsuranceName, party)
-                            Exec(cn, tx, "update patient_claims set " & If(level = "P", "insurance_id2", "insurance_id3") & " = @i where claim_id = @c", "@i", nextId, "@c", ClaimId)
-                        End If
-                    End If
-
-                    ' Spread the amounts over the lines in order; the last line takes what is left.
-                    Dim rest() As Decimal = {Math.Max(PaidAmt, 0), If(PostWriteOff <> 0, Math.Max(AdjustedAmt, 0) + Math.Max(WriteOffAmt, 0), 0),
-                                             Math.Max(DeductibleAmt, 0), Math.Max(CoInsuranceAmt, 0), Math.Max(CopayAmt, 0), Math.Max(RemainderAmt, 0)}
-                    Dim patLeft As Decimal = Math.Max(PaymentDetails.PatientPayment_Amount, 0)
-                    Dim patientPaid As Decimal = patLeft
-                    For i As Integer = 0 To lines.Rows.Count - 1
-                        Dim last As Boolean = (i = lines.Rows.Count - 1)
-                        Dim cap As Decimal = Math.Max(ToDec(lines.Rows(i)("ins_balance")), 0)
-                        Dim share(5) As Decimal
-                        For k As Integer = 0 To 5
-                            share(k) = If(last, rest(k), Math.Min(rest(k), cap))
-                            rest(k) -= share(k)
-                            If k < 5 Then cap = Math.Max(cap - share(k), 0)
-                        Next
-                        Dim patShare As Decimal = If(last, patLeft, Math.Min(patLeft, Math.Max(ToDec(lines.Rows(i)("pat_balance")), 0) + share(2) + share(3) + share(4)))
-                        patLeft -= patShare
-                        Dim lineId As Integer = ToInt(lines.Rows(i)("detail_id"))
-                        PostLine(cn, tx, ClaimId, checkId, PaymentId, lineId, PaymentDate, level, share, patShare, kind, plusDeduct, nextName, patientPay, Description)
-                        SaveAdjudication(cn, tx, lineId, level, PaymentDetails)
+                ' Spread the amounts over the lines in order; the last line takes what is left.
+                Dim rest() As Decimal = {Math.Max(PaidAmt, 0), If(PostWriteOff <> 0, Math.Max(AdjustedAmt, 0) + Math.Max(WriteOffAmt, 0), 0),
+                                         Math.Max(DeductibleAmt, 0), Math.Max(CoInsuranceAmt, 0), Math.Max(CopayAmt, 0), Math.Max(RemainderAmt, 0)}
+                Dim patLeft As Decimal = Math.Max(PaymentDetails.PatientPayment_Amount, 0)
+                Dim patientPaid As Decimal = patLeft
+                For i As Integer = 0 To lines.Rows.Count - 1
+                    Dim last As Boolean = (i = lines.Rows.Count - 1)
+                    Dim cap As Decimal = Math.Max(ToDec(lines.Rows(i)("ins_balance")), 0)
+                    Dim share(5) As Decimal
+                    For k As Integer = 0 To 5
+                        share(k) = If(last, rest(k), Math.Min(rest(k), cap))
+                        rest(k) -= share(k)
+                        If k < 5 Then cap = Math.Max(cap - share(k), 0)
                     Next
-                    If patientPaid > 0 And PaymentDetails.PatientPayment_DetailId > 0 Then
-                        AllocateCredit(cn, tx, PaymentDetails.PatientPayment_DetailId, patientPaid, ClaimId)
-                    End If
+                    Dim patShare As Decimal = If(last, patLeft, Math.Min(patLeft, Math.Max(ToDec(lines.Rows(i)("pat_balance")), 0) + share(2) + share(3) + share(4)))
+                    patLeft -= patShare
+                    Dim lineId As Integer = ToInt(lines.Rows(i)("detail_id"))
+                    PostLine(cn, tx, ClaimId, checkId, PaymentId, lineId, PaymentDate, level, share, patShare, kind, plusDeduct, nextName, patientPay, Description)
+                    SaveAdjudication(cn, tx, lineId, level, PaymentDetails)
+                Next
+                If patientPaid > 0 And PaymentDetails.PatientPayment_DetailId > 0 Then
+                    AllocateCredit(cn, tx, PaymentDetails.PatientPayment_DetailId, patientPaid, ClaimId)
+                End If
 
-                    ' Remember how this payer split the code for the patient's next posting.
-                    If Not patientPay And CptCodeId > 0 And AllowedAmt > 0 Then
-                        Dim insId As Integer = ToInt(cr(If(level = "S", "insurance_id2", If(level = "T", "insurance_id3", "insurance_id"))))
-                        Dim patId As Integer = ToInt(cr("patient_id"))
-                        Exec(cn, tx, "delete from patient_claims_ins_splits where patient_id = @p and insurance_id = @i and cpt_code_id = @cpt", "@p", patId, "@i", insId, "@cpt", CptCodeId)
-                        Exec(cn, tx, "insert into patient_claims_ins_splits (patient_id, insurance_id, cpt_code_id, allowed_amt, paid_amt, copay_amt, coins_amt, deductible_amt, responsible_party) " &
-                             " values (@p, @i, @cpt, @al, @pd, @cp, @ci, @de, @rp)", "@p", patId, "@i", insId, "@cpt", CptCodeId, "@al", AllowedAmt,
-                             "@pd", Math.Max(PaidAmt, 0), "@cp", Math.Max(CopayAmt, 0), "@ci", Math.Max(CoInsuranceAmt, 0), "@de", Math.Max(DeductibleAmt, 0), "@rp", Left(If(ResponsibleParty, "").Trim(), 30))
-                    End If
-                    RecalcClaim(cn, tx, ClaimId, False)
-                    UpdatePaymentHeader(cn, tx, PaymentId)
-                    tx.Commit()
-                    Return True
-                Catch
-                    tx.Rollback()
-                    Throw
-                End Try
-            End Using
+                ' Remember how this payer split the code for the patient's next posting.
+                If Not patientPay And CptCodeId > 0 And AllowedAmt > 0 Then
+                    Dim insId As Integer = ToInt(cr(If(level = "S", "insurance_id2", If(level = "T", "insurance_id3", "insurance_id"))))
+                    Dim patId As Integer = ToInt(cr("patient_id"))
+                    Exec(cn, tx, "delete from patient_claims_ins_splits where patient_id = @p and insurance_id = @i and cpt_code_id = @cpt", "@p", patId, "@i", insId, "@cpt", CptCodeId)
+                    Exec(cn, tx, "insert into patient_claims_ins_splits (patient_id, insurance_id, cpt_code_id, allowed_amt, paid_amt, copay_amt, coins_amt, deductible_amt, responsible_party) " &
+                         " values (@p, @i, @cpt, @al, @pd, @cp, @ci, @de, @rp)", "@p", patId, "@i", insId, "@cpt", CptCodeId, "@al", AllowedAmt,
+                         "@pd", Math.Max(PaidAmt, 0), "@cp", Math.Max(CopayAmt, 0), "@ci", Math.Max(CoInsuranceAmt, 0), "@de", Math.Max(DeductibleAmt, 0), "@rp", Left(If(ResponsibleParty, "").Trim(), 30))
+                End If
+                RecalcClaim(cn, tx, ClaimId, False)
+                UpdatePaymentHeader(cn, tx, PaymentId)
+                posted = True
+            End Sub)
+            Return posted
         End Function
 
         ''' <summary>

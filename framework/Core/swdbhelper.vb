@@ -7,29 +7,18 @@ Namespace Melralin.Solutions.swdbhelper
     Public Class dbHelper
 
         Public Shared Function ExecuteReader(ByVal conn As SqlConnection, ByVal type As CommandType, ByVal sql As String, ByVal ParamArray params() As SqlParameter) As SqlDataReader
-            Dim cmd As SqlCommand = NewCommand(conn, type, sql, params)
-            Dim rd As SqlDataReader = cmd.ExecuteReader()
-            cmd.Parameters.Clear()
-            Return rd
+            Return Run(conn, type, sql, params, Function(cmd) cmd.ExecuteReader())
         End Function
 
         Public Shared Function ExecuteNonQuery(ByVal conn As SqlConnection, ByVal type As CommandType, ByVal sql As String, ByVal ParamArray params() As SqlParameter) As Integer
-            Using cmd As SqlCommand = NewCommand(conn, type, sql, params)
-                Dim n As Integer = cmd.ExecuteNonQuery()
-                cmd.Parameters.Clear()
-                Return n
-            End Using
+            Return Run(conn, type, sql, params, Function(cmd) cmd.ExecuteNonQuery())
         End Function
 
         Public Shared Function ExecuteScalar(ByVal conn As SqlConnection, ByVal type As CommandType, ByVal sql As String, ByVal ParamArray params() As SqlParameter) As Object
-            Using cmd As SqlCommand = NewCommand(conn, type, sql, params)
-                Dim v As Object = cmd.ExecuteScalar()
-                cmd.Parameters.Clear()
-                Return v
-            End Using
+            Return Run(conn, type, sql, params, Function(cmd) cmd.ExecuteScalar())
         End Function
 
-        Private Shared Function NewCommand(ByVal conn As SqlConnection, ByVal type As CommandType, ByVal sql As String, ByVal params() As SqlParameter) As SqlCommand
+        Private Shared Function Run(Of T)(ByVal conn As SqlConnection, ByVal type As CommandType, ByVal sql As String, ByVal params() As SqlParameter, ByVal execute As Func(Of SqlCommand, T)) As T
             If conn.State = ConnectionState.Closed Then conn.Open()
             Dim cmd As New SqlCommand(sql, conn)
             cmd.CommandType = type
@@ -38,7 +27,9 @@ Namespace Melralin.Solutions.swdbhelper
                     If p IsNot Nothing Then cmd.Parameters.Add(p)
                 Next
             End If
-            Return cmd
+            Dim result As T = execute(cmd)
+            cmd.Parameters.Clear()
+            Return result
         End Function
 
     End Class

@@ -15,7 +15,6 @@ Namespace Melralin.Solutions.swfrmStandard
         Public Property ZScreenId As Integer
         ''' <summary>The table whose row the screen shows (see swfrmStandardSave).</summary>
         Public Property ZTableName As String = ""
-        Protected bViewOnly As Boolean
 
         Public Sub New()
             myDataset = New DataSet("myDataset")
@@ -41,11 +40,6 @@ Namespace Melralin.Solutions.swfrmStandard
         Public Overridable Function LoadComplete(ByVal bNew As Boolean) As Boolean
             Return True
         End Function
-
-        ''' <summary>Makes the screen read only: nothing on it can be saved.</summary>
-        Public Overridable Sub ViewOnly()
-            bViewOnly = True
-        End Sub
 
         ''' <summary>Shows the screen's data before LoadComplete; returns whether it is a new record.</summary>
         Protected Overridable Function LoadData() As Boolean

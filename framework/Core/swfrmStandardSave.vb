@@ -66,8 +66,8 @@ Namespace Melralin.Solutions.swfrmStandardSave
             Return CDate(_row("create_dt")).ToShortDateString()
         End Function
 
-        Public Overrides Sub ViewOnly()
-            MyBase.ViewOnly()
+        ''' <summary>Makes the screen read only: the Save button goes.</summary>
+        Public Sub ViewOnly()
             swButtonSave.Visible = False
         End Sub
 

@@ -95,7 +95,8 @@ Namespace SchedulerShared
                 "select a.claim_id as ""Claim"", p.last_name + ', ' + p.first_name as ""Patient"", i.name as ""Insurance"", " &
                 "a.insurance_level as ""Level"", a.status as ""Status"", a.total_amt as ""Billed"", a.balance as ""Balance"" " &
                 "from patient_claims a join patient p on a.patient_id = p.patient_id left join insurance i on a.insurance_id = i.insurance_id " &
-                "where a.claim_id in (" & String.Join(",", ClaimIds.ToArray().Select(Function(id) CInt(id).ToString()).ToArray()) & ") order by 2")
+                "where a.claim_id in (" & String.Join(",", Enumerable.Range(0, ClaimIds.Count).Select(Function(i) "@c" & i)) & ") order by 2",
+                ClaimIds.ToArray().Select(Function(id, i) New SqlParameter("@c" & i, CInt(id))).ToArray())
         End Sub
 
         Private Sub New(ByVal reportTitle As String, ByVal sql As String, ByVal ParamArray params() As SqlParameter)

@@ -139,7 +139,7 @@ Namespace EDI_835_Parser
                                 If El(e, i) = "" Then Continue For
                                 Dim adj As New Adjustments With {.CheckNo = mClaim.CheckNo, .ClaimSno = mClaim.ClaimSno,
                                     .LineItemSno = If(mLine Is Nothing, "0", mLine.LineItemSno), .GroupCode = El(e, 1),
-                                    .ReasonCode = El(e, i), .Amount = Dec(El(e, i + 1)), .Quantity = Dec(El(e, i + 2))}
+                                    .ReasonCode = El(e, i), .Amount = Dec(El(e, i + 1))}
                                 mAdjustments.Add(adj)
                                 AddAdjustment(adj)
                             Next

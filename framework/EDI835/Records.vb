@@ -61,7 +61,6 @@ Namespace EDI_835_Parser
         Public GroupCode As String = ""        ' CO, PR, OA, PI, CR
         Public ReasonCode As String = ""
         Public Amount As Decimal
-        Public Quantity As Decimal
     End Class
 
 End Namespace

@@ -203,15 +203,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property ColSel As Integer
-            Get
-                Return _colSel
-            End Get
-            Set(value As Integer)
-                SetCursor(_row, _col, _rowSel, value)
-            End Set
-        End Property
-
         Public ReadOnly Property MouseRow As Integer
             Get
                 Return _mouseRow
@@ -247,7 +238,7 @@ Namespace C1.Win.C1FlexGrid
             If r = _row AndAlso c = _col AndAlso rs = _rowSel AndAlso cs = _colSel Then Return True
             FinishEdit(True, False)
             If Not _inSelChange Then
-                Dim e As New RangeEventArgs(GetCellRange(_row, _col, _rowSel, _colSel), GetCellRange(r, c, rs, cs))
+                Dim e As New RangeEventArgs(GetCellRange(r, c, rs, cs))
                 _inSelChange = True
                 Try
                     RaiseEvent BeforeSelChange(Me, e)

@@ -173,7 +173,6 @@ Namespace C1.Win.C1FlexGrid
                 Next
                 Return
             End If
-            If groupOn >= 0 Then Throw New NotSupportedException("Subtotal makes grand totals only (groupOn -1).")
             Dim total As Decimal = 0, d As Decimal
             Dim node As Row = Nothing
             For i As Integer = Rows.Fixed To Rows.Count - 1

@@ -420,16 +420,44 @@ Namespace C1.Win.C1FlexGrid
         End Property
     End Class
 
+    ''' <summary>What the row and column collections share: the list, the Fixed (header) count, enumeration.</summary>
+    Public MustInherit Class RowColCollection(Of T As RowCol)
+        Implements IEnumerable(Of T)
+        Protected ReadOnly _grid As C1FlexGrid
+        Friend ReadOnly List As New List(Of T)
+        Private _fixed As Integer
+
+        Friend Sub New(grid As C1FlexGrid, fixed As Integer)
+            _grid = grid
+            _fixed = fixed
+        End Sub
+
+        Public Property Fixed As Integer
+            Get
+                Return Math.Min(_fixed, List.Count)
+            End Get
+            Set(value As Integer)
+                _fixed = value
+                _grid.StructureChanged()
+            End Set
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
+            Return List.GetEnumerator()
+        End Function
+
+        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return List.GetEnumerator()
+        End Function
+    End Class
+
     ''' <summary>The grid's rows; the first Fixed rows are headers.</summary>
     Public Class RowCollection
-        Implements IEnumerable(Of Row)
-        Private ReadOnly _grid As C1FlexGrid
-        Friend ReadOnly List As New List(Of Row)
-        Private _fixed As Integer = 1
+        Inherits RowColCollection(Of Row)
         Private _defaultSize As Integer = -1
 
         Friend Sub New(grid As C1FlexGrid)
-            _grid = grid
+            MyBase.New(grid, 1)
         End Sub
 
         Public Property Count As Integer
@@ -441,16 +469,6 @@ Namespace C1.Win.C1FlexGrid
                 While List.Count < value
                     List.Add(New Row(_grid) With {.Index = List.Count})
                 End While
-                _grid.StructureChanged()
-            End Set
-        End Property
-
-        Public Property Fixed As Integer
-            Get
-                Return Math.Min(_fixed, List.Count)
-            End Get
-            Set(value As Integer)
-                _fixed = value
                 _grid.StructureChanged()
             End Set
         End Property
@@ -510,25 +528,14 @@ Namespace C1.Win.C1FlexGrid
                 List(i).Index = i
             Next
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of Row) Implements IEnumerable(Of Row).GetEnumerator
-            Return List.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>The grid's columns, found by index or (ignoring case) by Name.</summary>
     Public Class ColumnCollection
-        Implements IEnumerable(Of Column)
-        Private ReadOnly _grid As C1FlexGrid
-        Friend ReadOnly List As New List(Of Column)
-        Private _fixed As Integer
+        Inherits RowColCollection(Of Column)
 
         Friend Sub New(grid As C1FlexGrid)
-            _grid = grid
+            MyBase.New(grid, 0)
         End Sub
 
         Public Property Count As Integer
@@ -545,16 +552,6 @@ Namespace C1.Win.C1FlexGrid
                 While List.Count < value
                     Add()
                 End While
-                _grid.StructureChanged()
-            End Set
-        End Property
-
-        Public Property Fixed As Integer
-            Get
-                Return Math.Min(_fixed, List.Count)
-            End Get
-            Set(value As Integer)
-                _fixed = value
                 _grid.StructureChanged()
             End Set
         End Property
@@ -581,14 +578,6 @@ Namespace C1.Win.C1FlexGrid
             _grid.StructureChanged()
             Return c
         End Function
-
-        Public Function GetEnumerator() As IEnumerator(Of Column) Implements IEnumerable(Of Column).GetEnumerator
-            Return List.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>Tree settings; Column is where Subtotal writes its caption.</summary>
@@ -612,12 +601,10 @@ Namespace C1.Win.C1FlexGrid
     Public Class RangeEventArgs
         Inherits EventArgs
 
-        Public Sub New(oldRange As CellRange, newRange As CellRange)
-            Me.OldRange = oldRange
+        Public Sub New(newRange As CellRange)
             Me.NewRange = newRange
         End Sub
 
-        Public ReadOnly Property OldRange As CellRange
         Public ReadOnly Property NewRange As CellRange
         Public Property Cancel As Boolean
     End Class

@@ -17,7 +17,6 @@ Namespace AxVSPDFViewerX
         Private _fileName As String = ""
         Private _pages As New List(Of PdfPageText)
         Private _zoom As Integer = 100
-        Private _activationCode, _licensee As String
         Private _printed As Integer
 
         Public Sub New()
@@ -44,10 +43,8 @@ Namespace AxVSPDFViewerX
             End Set
         End Property
 
-        ''' <summary>Stores the activation code and licensee; nothing is checked.</summary>
+        ''' <summary>Takes the activation code and licensee; none is needed or checked.</summary>
         Public Sub setActivationCode(ByVal code As String, ByVal licensee As String)
-            _activationCode = code
-            _licensee = licensee
         End Sub
 
         Public Sub Load(ByVal fileName As String)
