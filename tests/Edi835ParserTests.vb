@@ -79,9 +79,6 @@ Public Class Edi835ParserTests
         Assert.Equal("25,59", lines2(0).Modifiers)
         Assert.Equal(25D, lines2(1).AllowedAmt)
         Assert.Equal("20240304", c2.ToVisitDate)
-
-        Dim pdf As String = p.GeneratePDFReport("remit_two_checks.835", False)
-        Assert.StartsWith("%PDF", IO.File.ReadAllText(pdf))
     End Sub
 
     <Theory>

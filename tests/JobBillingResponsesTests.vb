@@ -1,6 +1,7 @@
 ' Job 9, billing responses (835): BillingResponses lists an 835 written for a claim made here,
-' Process opens BillingResponseViewer, the payer is linked, Apply posts the payment and records
+' Process opens BillingResponseViewer, the payer is linked, Apply posts the payment once and records
 ' the file, check and claim; Archive moves the file, PDF writes the report.
+Imports C1.Win.C1FlexGrid
 Imports Xunit
 
 Public Class JobBillingResponsesTests
@@ -8,12 +9,6 @@ Public Class JobBillingResponsesTests
     Public Sub New()
         OpenProgram()
     End Sub
-
-    Private Shared Function Setting(ByVal column As String) As String
-        Dim path As String = CStr(Scalar("select " & column & " from billing_settings where billing_settings_id = 1"))
-        IO.Directory.CreateDirectory(path)
-        Return path
-    End Function
 
     ''' <summary>
     ''' A claim of two charges (120 and 80) and an 835 for it in the response folder, made from
@@ -32,6 +27,12 @@ Public Class JobBillingResponsesTests
         Return {claimId.ToString, name, check}
     End Function
 
+    ''' <summary>Removes the 835 from the response folder or, archived, from the processed one.</summary>
+    Private Shared Sub RemoveRemit(ByVal name As String)
+        IO.File.Delete(IO.Path.Combine(Setting("electronic_response_path"), name))
+        IO.File.Delete(IO.Path.Combine(Setting("processed_edi835_path"), name))
+    End Sub
+
     Private Shared Function OpenResponses() As SchedulerBilling.BillingResponses
         Setting("processed_edi835_path")
         Dim f As New SchedulerBilling.BillingResponses()
@@ -40,7 +41,7 @@ Public Class JobBillingResponsesTests
     End Function
 
     Private Shared Function FileRow(ByVal f As SchedulerBilling.BillingResponses, ByVal name As String) As Integer
-        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgElectronicResponses")
+        Dim grid As C1FlexGrid = Member(Of C1FlexGrid)(f, "fgElectronicResponses")
         For r As Integer = 1 To grid.Rows.Count - 1
             If CStr(grid(r, "Response File")) = name Then Return r
         Next
@@ -49,16 +50,15 @@ Public Class JobBillingResponsesTests
 
     ''' <summary>Process on the file's row: the viewer BillingResponses opens.</summary>
     Private Shared Function OpenViewer(ByVal f As SchedulerBilling.BillingResponses, ByVal name As String) As SchedulerBilling.BillingResponseViewer
-        Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, name)
+        Member(Of C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, name)
         Click(f, "btOpen_Click")
-        Return Application.OpenForms.OfType(Of SchedulerBilling.BillingResponseViewer)().Last()
+        Return OpenForm(Of SchedulerBilling.BillingResponseViewer)()
     End Function
 
     ''' <summary>Links every check to the claim's insurer through the payer picker's answer, then clicks the check row.</summary>
     Private Shared Sub LinkPayer(ByVal viewer As SchedulerBilling.BillingResponseViewer, ByVal claimId As Integer)
         Dim ins As Integer = CInt(Scalar("select insurance_id from patient_claims where claim_id = @c", "@c", claimId))
-        Answering(Sub() viewer.GetType().GetMethod("GenericItemSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(viewer, {ins, "Blue Payer"}),
-                  Function(text) DialogResult.Yes)
+        Answering(Sub() Run(viewer, "GenericItemSelected", ins, "Blue Payer"), Function(text) DialogResult.Yes)
         Click(viewer, "fgPayors_Click")
     End Sub
 
@@ -70,108 +70,91 @@ Public Class JobBillingResponsesTests
     Public Sub ListsThe835AndApplyPostsThePaymentRecordsItAndArchives()
         Dim d As String() = ClaimAndRemit()
         Dim claimId As Integer = CInt(d(0))
-        Dim f As SchedulerBilling.BillingResponses = OpenResponses()
-        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgElectronicResponses")
-        Dim r As Integer = FileRow(f, d(1))
-        Assert.Equal({"ACME HEALTH PLAN", "1", "0", "200.00", "120.00", "Unprocessed"},
-                     {CStr(grid(r, "Payer")), CStr(grid(r, "Claims")), CStr(grid(r, "Denied")), CStr(grid(r, "AmtCharged")), CStr(grid(r, "Paid")), CStr(grid(r, "Status"))})
+        Try
+            Dim f As SchedulerBilling.BillingResponses = OpenResponses()
+            Dim grid As C1FlexGrid = Member(Of C1FlexGrid)(f, "fgElectronicResponses")
+            Dim r As Integer = FileRow(f, d(1))
+            Assert.Equal({"ACME HEALTH PLAN", "1", "0", "200.00", "120.00", "Unprocessed"},
+                         {CStr(grid(r, "Payer")), CStr(grid(r, "Claims")), CStr(grid(r, "Denied")), CStr(grid(r, "AmtCharged")), CStr(grid(r, "Paid")), CStr(grid(r, "Status"))})
 
-        Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
-        LinkPayer(viewer, claimId)
-        Assert.Equal({"Applied insurance payments."}, Apply(viewer).ToArray())
-        Assert.False(Member(Of Button)(viewer, "btApply").Enabled)
-        viewer.Close()
+            Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
+            LinkPayer(viewer, claimId)
+            Assert.Equal({"Applied insurance payments."}, Apply(viewer).ToArray())
+            Assert.False(Member(Of Button)(viewer, "btApply").Enabled)
+            Apply(viewer)   ' a second Apply does not post the claim again
+            viewer.Close()
 
-        Assert.Equal({40D, 120D, 0D, 40D}, {CDec(Scalar("select balance from patient_claims where claim_id = @c", "@c", claimId)),
-            CDec(Scalar("select ins_payments from patient_claims where claim_id = @c", "@c", claimId)),
-            CDec(Scalar("select ins_balance from patient_claims where claim_id = @c", "@c", claimId)),
-            CDec(Scalar("select pat_balance from patient_claims where claim_id = @c", "@c", claimId))})
-        Assert.Equal(120D, CDec(Scalar("select sum(trans_amt) from insurance_payment_distribution where claim_id = @c and trans_code = 'PrimInsPayment'", "@c", claimId)))
-        Assert.Equal(120D, CDec(Scalar("select amount from insurance_payments where check_insurance_no = @k", "@k", d(2))))
-        Dim fileId As Integer = CInt(Scalar("select file_id from edi_835_files where file_name = @n and status = 'Completed'", "@n", d(1)))
-        Assert.Equal(fileId, CInt(Scalar("select file_id from edi_835_checks where check_number = @k", "@k", d(2))))
-        Assert.Equal("Completed", CStr(Scalar("select c.status from edi_835_claims c join edi_835_checks k on k.check_id = c.check_id where k.check_number = @k", "@k", d(2))))
-        f.Close()
+            Assert.Equal({40D, 120D, 0D, 40D}, {CDec(Scalar("select balance from patient_claims where claim_id = @c", "@c", claimId)),
+                CDec(Scalar("select ins_payments from patient_claims where claim_id = @c", "@c", claimId)),
+                CDec(Scalar("select ins_balance from patient_claims where claim_id = @c", "@c", claimId)),
+                CDec(Scalar("select pat_balance from patient_claims where claim_id = @c", "@c", claimId))})
+            Assert.Equal(120D, CDec(Scalar("select sum(trans_amt) from insurance_payment_distribution where claim_id = @c and trans_code = 'PrimInsPayment'", "@c", claimId)))
+            Assert.Equal(120D, CDec(Scalar("select amount from insurance_payments where check_insurance_no = @k", "@k", d(2))))
+            Dim fileId As Integer = CInt(Scalar("select file_id from edi_835_files where file_name = @n and status = 'Completed'", "@n", d(1)))
+            Assert.Equal(fileId, CInt(Scalar("select file_id from edi_835_checks where check_number = @k", "@k", d(2))))
+            Assert.Equal({"Completed"}, Column("select c.status from edi_835_claims c join edi_835_checks k on k.check_id = c.check_id where k.check_number = @k", "@k", d(2)).ToArray())
+            f.Close()
 
-        ' Listed again it shows Completed; Archive moves it to the processed folder without asking.
-        f = OpenResponses()
-        Assert.Equal("Completed", CStr(Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgElectronicResponses")(FileRow(f, d(1)), "Status")))
-        Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, d(1))
-        Assert.Empty(Answering(Sub() Click(f, "btArchive_Click"), Function(text) DialogResult.No))
-        f.Close()
-        Assert.False(IO.File.Exists(IO.Path.Combine(Setting("electronic_response_path"), d(1))))
-        Assert.True(IO.File.Exists(IO.Path.Combine(Setting("processed_edi835_path"), d(1))))
-        IO.File.Delete(IO.Path.Combine(Setting("processed_edi835_path"), d(1)))
+            ' Listed again it shows Completed; Archive moves it to the processed folder without asking.
+            f = OpenResponses()
+            Assert.Equal("Completed", CStr(Member(Of C1FlexGrid)(f, "fgElectronicResponses")(FileRow(f, d(1)), "Status")))
+            Member(Of C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, d(1))
+            Assert.Empty(Answering(Sub() Click(f, "btArchive_Click"), Function(text) DialogResult.No))
+            f.Close()
+            Assert.False(IO.File.Exists(IO.Path.Combine(Setting("electronic_response_path"), d(1))))
+            Assert.True(IO.File.Exists(IO.Path.Combine(Setting("processed_edi835_path"), d(1))))
+        Finally
+            RemoveRemit(d(1))
+        End Try
     End Sub
 
     <Fact>
     Public Sub PdfWritesTheReportOfTheFile()
         Dim d As String() = ClaimAndRemit()
         Dim pdf As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileNameWithoutExtension(d(1)) & ".pdf")
-        IO.File.Delete(pdf)
-        Dim f As SchedulerBilling.BillingResponses = OpenResponses()
-        Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, d(1))
-        Assert.Empty(Answering(Sub() Click(f, "btPDF_Click"), Function(text) DialogResult.OK))
-        f.Close()
-        Assert.StartsWith("%PDF", IO.File.ReadAllText(pdf))
-        Dim shown As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Text = IO.Path.GetFileName(pdf))
-        Assert.Single(shown.Controls.OfType(Of AxVSPDFViewerX.AxVSPDFViewer)())
-        shown.Close()
-        IO.File.Delete(IO.Path.Combine(Setting("electronic_response_path"), d(1)))
+        Try
+            Dim f As SchedulerBilling.BillingResponses = OpenResponses()
+            Member(Of C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, d(1))
+            Assert.Empty(Answering(Sub() Click(f, "btPDF_Click"), Function(text) DialogResult.OK))
+            f.Close()
+            Assert.StartsWith("%PDF", IO.File.ReadAllText(pdf))
+            Dim shown As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Text = IO.Path.GetFileName(pdf))
+            Assert.Single(shown.Controls.OfType(Of AxVSPDFViewerX.AxVSPDFViewer)())
+            shown.Close()
+        Finally
+            RemoveRemit(d(1))
+            IO.File.Delete(pdf)
+        End Try
     End Sub
 
+    ' An unlinked check cannot be marked to process; the file that an Apply then records without
+    ' posting keeps the check, applied later, under its id.
     <Fact>
-    Public Sub AnUnlinkedCheckCannotBeMarkedToProcess()
+    Public Sub AnUnlinkedCheckCannotBeMarkedToProcessAndWhenAppliedLaterIsRecordedUnderTheFile()
         Dim d As String() = ClaimAndRemit()
-        Dim f As SchedulerBilling.BillingResponses = OpenResponses()
-        Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
-        Dim payors As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(viewer, "fgPayors")
-        Assert.Equal("N", CStr(payors(1, "Linked")))
-        payors(1, "Process") = True
-        Dim shown As List(Of String) = Answering(Sub() viewer.GetType().GetMethod("fgPayors_CellChecked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(viewer, {payors, New C1.Win.C1FlexGrid.RowColEventArgs(1, payors.Cols("Process").Index)}), Function(text) DialogResult.OK)
-        Assert.Equal({"A check must be linked to a Payor before it can be marked to process"}, shown.ToArray())
-        Assert.False(CBool(payors(1, "Process")))
-        viewer.Close()
-        f.Close()
-        IO.File.Delete(IO.Path.Combine(Setting("electronic_response_path"), d(1)))
-    End Sub
+        Try
+            Dim f As SchedulerBilling.BillingResponses = OpenResponses()
+            Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
+            Dim payors As C1FlexGrid = Member(Of C1FlexGrid)(viewer, "fgPayors")
+            Assert.Equal("N", CStr(payors(1, "Linked")))
+            payors(1, "Process") = True
+            Dim shown As List(Of String) = Answering(Sub() Run(viewer, "fgPayors_CellChecked", payors, New RowColEventArgs(1, payors.Cols("Process").Index)), Function(text) DialogResult.OK)
+            Assert.Equal({"A check must be linked to a Payor before it can be marked to process"}, shown.ToArray())
+            Assert.False(CBool(payors(1, "Process")))
+            Apply(viewer)
+            viewer.Close()
+            Dim fileId As Integer = CInt(Scalar("select file_id from edi_835_files where file_name = @n", "@n", d(1)))
+            Assert.Equal(0, CInt(Scalar("select count(*) from edi_835_checks where check_number = @k", "@k", d(2))))
 
-    ''' <summary>Apply a second time does not post the claim again.</summary>
-    <Fact>
-    Public Sub ApplyTwicePostsTheClaimOnce()
-        Dim d As String() = ClaimAndRemit()
-        Dim claimId As Integer = CInt(d(0))
-        Dim f As SchedulerBilling.BillingResponses = OpenResponses()
-        Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
-        LinkPayer(viewer, claimId)
-        Apply(viewer)
-        Apply(viewer)
-        viewer.Close()
-        f.Close()
-        Assert.Equal(120D, CDec(Scalar("select ins_payments from patient_claims where claim_id = @c", "@c", claimId)))
-        Assert.Equal(1, CInt(Scalar("select count(*) from edi_835_claims c join edi_835_checks k on k.check_id = c.check_id where k.check_number = @k", "@k", d(2))))
-        IO.File.Delete(IO.Path.Combine(Setting("electronic_response_path"), d(1)))
-    End Sub
-
-    ''' <summary>A file recorded by an earlier Apply that posted nothing keeps its checks under its id.</summary>
-    <Fact>
-    Public Sub ACheckAppliedLaterIsRecordedUnderTheFile()
-        Dim d As String() = ClaimAndRemit()
-        Dim f As SchedulerBilling.BillingResponses = OpenResponses()
-        Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
-        Apply(viewer)
-        viewer.Close()
-        Dim fileId As Integer = CInt(Scalar("select file_id from edi_835_files where file_name = @n", "@n", d(1)))
-        Assert.Equal(0, CInt(Scalar("select count(*) from edi_835_checks where check_number = @k", "@k", d(2))))
-
-        viewer = OpenViewer(f, d(1))
-        LinkPayer(viewer, CInt(d(0)))
-        Apply(viewer)
-        viewer.Close()
-        f.Close()
-        Assert.Equal(fileId, CInt(Scalar("select file_id from edi_835_checks where check_number = @k", "@k", d(2))))
-        IO.File.Delete(IO.Path.Combine(Setting("electronic_response_path"), d(1)))
+            viewer = OpenViewer(f, d(1))
+            LinkPayer(viewer, CInt(d(0)))
+            Apply(viewer)
+            viewer.Close()
+            f.Close()
+            Assert.Equal(fileId, CInt(Scalar("select file_id from edi_835_checks where check_number = @k", "@k", d(2))))
+        Finally
+            RemoveRemit(d(1))
+        End Try
     End Sub
 
 End Class

@@ -10,17 +10,11 @@ Public Class JobEligibilityInquiryTests
 
     ''' <summary>A patient with a case whose verification failed and an appointment today; returns {patient id, case id}.</summary>
     Private Shared Function NewCase(ByVal last As String, ByVal policy As String) As Integer()
-        Dim prov As Integer = Melralin.Solutions.globals.swglobals.GetKey("providers", "provider_id")
-        Scalar("insert into providers (provider_id, first_name, last_name, npi) values (@id, 'Robert', 'Smith', '1245319599')", "@id", prov)
-        Dim ins As Integer = Melralin.Solutions.globals.swglobals.GetKey("insurance", "insurance_id")
-        Scalar("insert into insurance (insurance_id, name, zip, payer_id) values (@id, 'Verify Payer', '60601', 'VP777')", "@id", ins)
-        Dim pat As Integer = Melralin.Solutions.globals.swglobals.GetKey("patient", "patient_id")
-        Scalar("insert into patient (patient_id, first_name, last_name) values (@id, 'Ann', @l)", "@id", pat, "@l", last)
-        Dim cs As Integer = Melralin.Solutions.globals.swglobals.GetKey("cases", "case_id")
-        Scalar("insert into cases (case_id, patient_id, provider_id, insurance_id, insur_policy_no, ins1_verification_status) values (@id, @p, @pr, @i, @n, 'Failed')",
-               "@id", cs, "@p", pat, "@pr", prov, "@i", ins, "@n", policy)
-        Scalar("insert into appointments (appointment_id, patient_id, case_id, provider_id, start_dt) values (@id, @p, @c, @pr, @d)",
-               "@id", Melralin.Solutions.globals.swglobals.GetKey("appointments", "appointment_id"), "@p", pat, "@c", cs, "@pr", prov, "@d", Date.Today.AddHours(9))
+        Dim prov As Integer = AddRow("providers", "provider_id", "first_name, last_name, npi", "Robert", "Smith", "1245319599")
+        Dim ins As Integer = AddRow("insurance", "insurance_id", "name, zip, payer_id", "Verify Payer", "60601", "VP777")
+        Dim pat As Integer = AddRow("patient", "patient_id", "first_name, last_name", "Ann", last)
+        Dim cs As Integer = AddRow("cases", "case_id", "patient_id, provider_id, insurance_id, insur_policy_no, ins1_verification_status", pat, prov, ins, policy, "Failed")
+        AddRow("appointments", "appointment_id", "patient_id, case_id, provider_id, start_dt", pat, cs, prov, Date.Today.AddHours(9))
         Return {pat, cs}
     End Function
 
@@ -32,8 +26,7 @@ Public Class JobEligibilityInquiryTests
     Public Sub VerifyWritesThe270OfTheSelectedCaseRecordsItAndMarksOnlyThatCase()
         Dim chosen As Integer() = NewCase("Chosen", "POL270A")
         Dim other As Integer() = NewCase("Other", "POL270B")
-        Dim path As String = CStr(Scalar("select edi270_path from billing_settings where billing_settings_id = 1"))
-        IO.Directory.CreateDirectory(path)
+        Dim path As String = Setting("edi270_path")
         Dim before As Integer = CInt(Scalar("select coalesce(max(file_id), 0) from edi270_file"))
 
         Dim f As New SchedulerBilling.UnverifiedPatients(2)
@@ -44,20 +37,23 @@ Public Class JobEligibilityInquiryTests
         Dim rows As List(Of Integer) = Enumerable.Range(1, grid.Rows.Count - 1).Where(Function(r) {chosen(1), other(1)}.Contains(CInt(grid(r, "case_id")))).ToList()
         Assert.Equal(2, rows.Count)
         grid(rows.First(Function(r) CInt(grid(r, "case_id")) = chosen(1)), "Select") = True
-        Assert.Empty(Answering(Sub() Click(f, "btnVerify_Click"), Function(text) DialogResult.OK))
+        Dim shown As List(Of String) = Answering(Sub() Click(f, "btnVerify_Click"), Function(text) DialogResult.OK)
         f.Close()
-
-        Assert.Equal("Under Verification", Status(chosen(1)))
-        Assert.Equal("Failed", Status(other(1)))
         Dim name As String = CStr(Scalar("select file_name from edi270_file where file_id = @f", "@f", before + 1))
-        Dim edi As String = IO.File.ReadAllText(IO.Path.Combine(path, name))
-        Assert.StartsWith("ISA*", edi)
-        Assert.Contains("~GS*HS*", edi)
-        Assert.Contains("~ST*270*", edi)
-        Assert.Contains("~NM1*PR*2******PI*VP777~", edi)
-        Assert.Contains("~NM1*IL*1*Chosen*Ann****MI*POL270A~", edi)
-        Assert.DoesNotContain("Other", edi)
-        IO.File.Delete(IO.Path.Combine(path, name))
+        Try
+            Assert.Empty(shown)
+            Assert.Equal("Under Verification", Status(chosen(1)))
+            Assert.Equal("Failed", Status(other(1)))
+            Dim edi As String = IO.File.ReadAllText(IO.Path.Combine(path, name))
+            Assert.StartsWith("ISA*", edi)
+            Assert.Contains("~GS*HS*", edi)
+            Assert.Contains("~ST*270*", edi)
+            Assert.Contains("~NM1*PR*2******PI*VP777~", edi)
+            Assert.Contains("~NM1*IL*1*Chosen*Ann****MI*POL270A~", edi)
+            Assert.DoesNotContain("Other", edi)
+        Finally
+            IO.File.Delete(IO.Path.Combine(path, name))
+        End Try
     End Sub
 
     <Fact>

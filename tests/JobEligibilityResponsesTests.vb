@@ -8,18 +8,18 @@ Public Class JobEligibilityResponsesTests
         OpenProgram()
     End Sub
 
-    Private Shared Function Setting(ByVal column As String) As String
-        Dim path As String = CStr(Scalar("select " & column & " from billing_settings where billing_settings_id = 1"))
-        IO.Directory.CreateDirectory(path)
-        Return path
-    End Function
-
     ''' <summary>tests/data/eligibility_two_patients.271 put in the 271 folder under a new name.</summary>
     Private Shared Function Put271() As String
         Dim name As String = "elig_" & Guid.NewGuid().ToString("N") & ".271"
         IO.File.Copy(IO.Path.Combine(AppContext.BaseDirectory, "data", "eligibility_two_patients.271"), IO.Path.Combine(Setting("edi270_processed_path"), name))
         Return name
     End Function
+
+    ''' <summary>Removes the 271 from its folder or, archived, from the archive.</summary>
+    Private Shared Sub Remove271(ByVal name As String)
+        IO.File.Delete(IO.Path.Combine(Setting("edi270_processed_path"), name))
+        IO.File.Delete(IO.Path.Combine(Setting("edi_processed271"), name))
+    End Sub
 
     Private Shared Sub ClickFile(ByVal f As SchedulerBilling.Insurance_Verification_Responses, ByVal name As String)
         Dim files As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgFileList")
@@ -30,39 +30,44 @@ Public Class JobEligibilityResponsesTests
     <Fact>
     Public Sub ListsThePatientsOfThe271AndApplyArchivesIt()
         Dim name As String = Put271()
-        Dim f As New SchedulerBilling.Insurance_Verification_Responses()
-        f.Show()
-        ClickFile(f, name)
-        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgPatientList")
-        Dim listed = Enumerable.Range(1, grid.Rows.Count - 1).Select(Function(r) String.Join("|", {"First Name", "Last Name", "Insurance", "Ins. Policy No", "Status", "insurance_id"}.Select(Function(c) CStr(grid(r, c))))).ToArray()
-        Assert.Equal({"JANE|DOE|ACME HEALTH PLAN|W123456|ACME GOLD PPO|ACME01", "ANNA|SMITH|BETA INSURANCE CO|B778899|BETA SILVER HMO|BETA02"}, listed)
+        Try
+            Dim f As New SchedulerBilling.Insurance_Verification_Responses()
+            f.Show()
+            ClickFile(f, name)
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgPatientList")
+            Dim listed = Enumerable.Range(1, grid.Rows.Count - 1).Select(Function(r) String.Join("|", {"First Name", "Last Name", "Insurance", "Ins. Policy No", "Status", "insurance_id"}.Select(Function(c) CStr(grid(r, c))))).ToArray()
+            Assert.Equal({"JANE|DOE|ACME HEALTH PLAN|W123456|ACME GOLD PPO|ACME01", "ANNA|SMITH|BETA INSURANCE CO|B778899|BETA SILVER HMO|BETA02"}, listed)
 
-        Assert.Empty(Answering(Sub() Click(f, "btnApply_Click"), Function(text) DialogResult.OK))
-        f.Close()
-        Assert.False(IO.File.Exists(IO.Path.Combine(Setting("edi270_processed_path"), name)))
-        Assert.True(IO.File.Exists(IO.Path.Combine(Setting("edi_processed271"), name)))
-        IO.File.Delete(IO.Path.Combine(Setting("edi_processed271"), name))
+            Assert.Empty(Answering(Sub() Click(f, "btnApply_Click"), Function(text) DialogResult.OK))
+            f.Close()
+            Assert.False(IO.File.Exists(IO.Path.Combine(Setting("edi270_processed_path"), name)))
+            Assert.True(IO.File.Exists(IO.Path.Combine(Setting("edi_processed271"), name)))
+        Finally
+            Remove271(name)
+        End Try
     End Sub
 
     <Fact>
     Public Sub ApplyWithoutAnArchiveFolderSaysSoAndKeepsTheFile()
         Dim name As String = Put271()
         Dim archive As String = Setting("edi_processed271")
-        Scalar("update billing_settings set edi_processed271 = '' where billing_settings_id = 1")
-        Dim f As SchedulerBilling.Insurance_Verification_Responses
         Try
-            f = New SchedulerBilling.Insurance_Verification_Responses()
+            Scalar("update billing_settings set edi_processed271 = '' where billing_settings_id = 1")
+            Dim f As SchedulerBilling.Insurance_Verification_Responses
+            Try
+                f = New SchedulerBilling.Insurance_Verification_Responses()
+            Finally
+                Scalar("update billing_settings set edi_processed271 = @p where billing_settings_id = 1", "@p", archive)
+            End Try
+            f.Show()
+            ClickFile(f, name)
+            Dim shown As List(Of String) = Answering(Sub() Click(f, "btnApply_Click"), Function(text) DialogResult.OK)
+            f.Close()
+            Assert.Equal({"Archived path for EDI 271 has not been set on billing settings."}, shown.ToArray())
+            Assert.True(IO.File.Exists(IO.Path.Combine(Setting("edi270_processed_path"), name)))
         Finally
-            Scalar("update billing_settings set edi_processed271 = @p where billing_settings_id = 1", "@p", archive)
+            Remove271(name)
         End Try
-        f.Show()
-        ClickFile(f, name)
-        Dim shown As List(Of String) = Answering(Sub() Click(f, "btnApply_Click"), Function(text) DialogResult.OK)
-        f.Close()
-        Assert.Equal({"Archived path for EDI 271 has not been set on billing settings."}, shown.ToArray())
-        Dim kept As String = IO.Path.Combine(Setting("edi270_processed_path"), name)
-        Assert.True(IO.File.Exists(kept))
-        IO.File.Delete(kept)
     End Sub
 
 End Class

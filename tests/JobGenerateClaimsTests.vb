@@ -3,57 +3,10 @@
 ' charges as fee history on the patient and makes no claim.
 Imports Xunit
 
-Friend Module ClaimsJobData
-
-    ''' <summary>Inserts a row with the next key of the table; returns the key.</summary>
-    Public Function AddRow(ByVal table As String, ByVal key As String, ByVal cols As String, ByVal ParamArray values() As Object) As Integer
-        Dim id As Integer = Melralin.Solutions.globals.swglobals.GetKey(table, key)
-        Dim args As New List(Of Object) From {"@id", id}
-        For i As Integer = 0 To values.Length - 1
-            args.Add("@v" & i.ToString) : args.Add(values(i))
-        Next
-        Scalar("insert into " & table & " (" & key & ", " & cols & ") values (@id, " &
-               String.Join(", ", Enumerable.Range(0, values.Length).Select(Function(i) "@v" & i.ToString)) & ")", args.ToArray())
-        Return id
-    End Function
-
-    ''' <summary>A patient (last name unique) with a case on a new paper insurer, referred by another
-    ''' patient; returns {patient, case, cpt 98941, cpt 97110}.</summary>
-    Public Function NewPatientCase() As Integer()
-        Dim ins As Integer = AddRow("insurance", "insurance_id", "name, address1, city, state, zip, payer_id, billing_method", "Gen Payer", "1 Payer Way", "Springfield", "IL", "62701", "GP001", "Paper")
-        Dim prov As Integer = AddRow("providers", "provider_id", "first_name, last_name, npi", "Robert", "Adams", "1234567893")
-        Dim ref As Integer = AddRow("patient", "patient_id", "first_name, last_name", "Dan", "Referrer")
-        Dim pat As Integer = AddRow("patient", "patient_id", "first_name, last_name, date_of_birth, sex, address_1, city, state, zip", "Gina", "Gen", #5/6/1970#, "Female", "2 Main St", "Springfield", "IL", "62702")
-        Scalar("update patient set last_name = @n where patient_id = @p", "@n", "Gen" & pat.ToString, "@p", pat)
-        Dim cs As Integer = AddRow("cases", "case_id", "patient_id, provider_id, office_id, insurance_id, referral_id, insur_policy_no, insur_rel_to_patient", pat, prov, 1, ins, ref, "POL1", "Self")
-        Dim cpt1 As Integer = AddRow("cpt_codes", "cpt_code_id", "cpt_code, description, type, file_to_insurance", "98941", "Manipulation", "Billing", "Y")
-        Dim cpt2 As Integer = AddRow("cpt_codes", "cpt_code_id", "cpt_code, description, type, file_to_insurance", "97110", "Exercise", "Billing", "Y")
-        Return {pat, cs, cpt1, cpt2}
-    End Function
-
-    ''' <summary>An unbilled fee-history charge of the given lines (cpt id, amount pairs); returns its payment id.</summary>
-    Public Function AddFeeHistory(ByVal pc() As Integer, ByVal dt As Date, ByVal ParamArray lines() As Object) As Integer
-        Dim pay As Integer = AddRow("patient_payment", "payment_id", "patient_id, case_id, office_id, payment_dt, calc_level, pat_payments, pat_balance", pc(0), pc(1), 1, dt, 1, 0D, 0D)
-        For i As Integer = 0 To lines.Length - 2 Step 2
-            Scalar("insert into patient_payment_detail (payment_id, cpt_code_id, units, amt, total_amt, ins_balance, pat_balance, ins_due_amt, pat_due_amt) values (@p, @c, 1, @a, @a, @a, 0, @a, 0)",
-                   "@p", pay, "@c", lines(i), "@a", CDec(lines(i + 1)))
-        Next
-        Return pay
-    End Function
-
-    ''' <summary>Sets the screen's patient filter as its patient search does.</summary>
-    Public Sub UsePatient(ByVal f As Form, ByVal patientId As Integer)
-        f.GetType().GetMethod("PatientReferral", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {patientId, "Patient"})
-        Member(Of CheckBox)(f, "cbUsePatient").Checked = True
-    End Sub
-
-End Module
-
 Public Class JobGenerateClaimsTests
 
     Public Sub New()
         OpenProgram()
-        Scalar("update scheduler_settings set generating_claims = 'N'")
     End Sub
 
     <Fact>

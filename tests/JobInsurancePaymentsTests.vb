@@ -24,7 +24,7 @@ Public Class JobInsurancePaymentsTests
 
             ' New: a blank amount is refused with the form's message; then the check is saved.
             Click(list, "pbNew_Click")
-            Dim edit As SchedulerBilling.InsurancePaymentEdit = PaymentScenario.OpenForm(Of SchedulerBilling.InsurancePaymentEdit)()
+            Dim edit As SchedulerBilling.InsurancePaymentEdit = OpenForm(Of SchedulerBilling.InsurancePaymentEdit)()
             Member(Of swComboBox)(edit, "cmbInsurance").SelectedValue = s.Ins2
             Member(Of swComboBox)(edit, "cmbPaymentMethod").Text = "EFT"
             Dim checkNo As String = "NEW" & s.CheckId.ToString
@@ -41,13 +41,15 @@ Public Class JobInsurancePaymentsTests
             ' Edit: the amount changes.
             fg.Row = ListRow(fg, checkNo)
             Click(list, "pbEdit_Click")
-            edit = PaymentScenario.OpenForm(Of SchedulerBilling.InsurancePaymentEdit)()
+            edit = OpenForm(Of SchedulerBilling.InsurancePaymentEdit)()
             Assert.Equal("300.00", Member(Of swTextBox)(edit, "txtAmount").Text)
             Member(Of swTextBox)(edit, "txtAmount").Text = "350.00"
             Assert.True(edit.Save())
             Assert.Equal(350D, CDec(Scalar("select amount from insurance_payments where insurance_payment_id = @k", "@k", key)))
 
-            ' Filter on the check number.
+            ' Filter on the payer and the check number.
+            Dim payer As swComboBox = Member(Of swComboBox)(list, "cmbInsurance")
+            payer.SelectedValue = s.Ins1
             Member(Of swTextBox)(list, "txtCheckTracer").Text = s.CheckNo
             Click(list, "pbSearch_Click")
             Assert.Equal(2, fg.Rows.Count)
@@ -60,7 +62,7 @@ Public Class JobInsurancePaymentsTests
             Assert.Equal(430D, CDec(fg(1, "colRemaining")))
             fg.Row = 1
             Click(list, "pbShowClaims_Click")
-            Dim distrib As SchedulerBilling.InsurancePaymentDistrib = PaymentScenario.OpenForm(Of SchedulerBilling.InsurancePaymentDistrib)()
+            Dim distrib As SchedulerBilling.InsurancePaymentDistrib = OpenForm(Of SchedulerBilling.InsurancePaymentDistrib)()
             Dim claims As C1FlexGrid = Member(Of C1FlexGrid)(distrib, "fgClaimsList")
             Assert.Equal(s.ClaimId, CInt(claims(1, 0)))
             Assert.Equal(70D, CDec(claims(2, "colBalance")))   ' the line's payment
@@ -70,6 +72,7 @@ Public Class JobInsurancePaymentsTests
             shown = Answering(Sub() Click(list, "pbRemove_Click"), Function(t) DialogResult.Yes)
             Assert.Contains("There are transactions attached to this payment", shown(2))
             Assert.Equal(1D, CDec(Scalar("select count(*) from insurance_payments where insurance_payment_id = @k", "@k", s.CheckId)))
+            payer.SelectedValue = s.Ins2
             Member(Of swTextBox)(list, "txtCheckTracer").Text = checkNo
             Click(list, "pbSearch_Click")
             fg.Row = 1

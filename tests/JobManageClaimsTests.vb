@@ -1,8 +1,8 @@
 ' Job 2, manage claims: ManageClaims as the menu opens it lists a patient's claims with counts,
 ' Verify Claims records a missing diagnosis and shows it in the Errors pane, Transactions shows a
-' posting and Reverse restores the balance (refusing a part of one day's postings), Remove Claim
-' refuses a filed claim and removes a pending one, Edit Claim saves, Get Patient Info and the
-' Timely Report (EOB) show the claim's patient and postings.
+' posting and Reverse restores the balance (refusing part of one day's postings, doing nothing
+' with nothing ticked), Remove Claim refuses a filed claim and removes a pending one, Edit Claim
+' saves, Get Patient Info and the Timely Report (EOB) show the claim's patient and postings.
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
@@ -31,17 +31,7 @@ Public Class JobManageClaimsTests
     End Function
 
     Private Shared Function DetailIds(ByVal claimId As Integer) As Integer()
-        Dim ids As New List(Of Integer)
-        Using c As New SqlClient.SqlCommand("select d.detail_id from patient_claims_payments c, patient_payment_detail d where c.claim_id = @c and d.payment_id = c.payment_id order by d.detail_id",
-                                            Melralin.Solutions.globals.swglobals.gDBConnection1)
-            c.Parameters.AddWithValue("@c", claimId)
-            Using r As SqlClient.SqlDataReader = c.ExecuteReader()
-                While r.Read()
-                    ids.Add(r.GetInt32(0))
-                End While
-            End Using
-        End Using
-        Return ids.ToArray()
+        Return Column("select d.detail_id from patient_claims_payments c, patient_payment_detail d where c.claim_id = @c and d.payment_id = c.payment_id order by d.detail_id", "@c", claimId).Cast(Of Integer).ToArray()
     End Function
 
     Private Shared Function Distributions(ByVal claimId As Integer) As Integer
@@ -79,16 +69,14 @@ Public Class JobManageClaimsTests
         Dim chosen As New List(Of Integer)
         AddHandler search.PatientReferral, Sub(id As Integer, name As String) chosen.Add(id)
         search.Show()
-        Dim field = Function(name As String) GetType(Melralin.Solutions.chirowrite.patient.PatientSearch).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        CType(field("txtName").GetValue(search), TextBox).Text = "gen" & pc(0).ToString
-        Dim list As ListView = CType(field("lstPatients").GetValue(search), ListView)
-        Dim run = Sub(m As String) GetType(Melralin.Solutions.chirowrite.patient.PatientSearch).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(search, Nothing)
-        run("Search")
+        CType(Field(search, "txtName"), TextBox).Text = "gen" & pc(0).ToString
+        Dim list As ListView = CType(Field(search, "lstPatients"), ListView)
+        Run(search, "Search")
         Assert.Equal(1, list.Items.Count)
         Assert.Equal("05/06/1970", list.Items(0).SubItems(2).Text)
-        Assert.Equal({"Please select a patient."}, Answering(Sub() run("Choose"), Function(t) DialogResult.OK).ToArray())
+        Assert.Equal({"Please select a patient."}, Answering(Sub() Run(search, "Choose"), Function(t) DialogResult.OK).ToArray())
         list.Items(0).Selected = True
-        run("Choose")
+        Run(search, "Choose")
         Assert.Equal({pc(0)}, chosen.ToArray())
     End Sub
 
@@ -125,13 +113,15 @@ Public Class JobManageClaimsTests
         Post(claimId, check, details(0), #3/20/2024#, 50D, 10D, 5D)
         Post(claimId, check, details(1), #3/25/2024#, 40D, 5D, 0D)
         Assert.Equal(5D, CDec(Scalar("select balance from patient_claims where claim_id = @c", "@c", claimId)))
+        Assert.Equal("Settled", Scalar("select status from patient_claims where claim_id = @c", "@c", claimId))
 
         Dim f As SchedulerBilling.ManageClaims = OpenForPatient(claimId)
         Dim t As C1FlexGrid = Grid(f, "fgTransactions")
         Assert.Equal(5, Enumerable.Range(1, t.Rows.Count - 1).Count(Function(r) CStr(t(r, "colType")) = "T"))
         Assert.Contains(Enumerable.Range(1, t.Rows.Count - 1), Function(r) CStr(t(r, "colTrans")) = "PrimInsPayment #CHK77" AndAlso CDec(t(r, "colAmount")) = 50D)
 
-        ' Part of one day's postings: refused with the screen's message.
+        ' Nothing ticked reverses nothing; part of one day's postings is refused with the screen's message.
+        Reverse(f, {})
         Dim oneRow As Integer = Enumerable.Range(1, t.Rows.Count - 1).First(Function(r) CStr(t(r, "colDistribDt")) = "03/20/2024")
         For r As Integer = 1 To t.Rows.Count - 1
             t.Rows(r).Selected = (r = oneRow)
@@ -140,27 +130,15 @@ Public Class JobManageClaimsTests
         Assert.Equal("All transaction items performed on the same date must be reversed at the same time.", shown.Last())
         Assert.Equal(5, Distributions(claimId))
 
-        Reverse(f, {"03/25/2024"})
-        Assert.Equal(3, Distributions(claimId))
-        Assert.Equal(45D, CDec(Scalar("select ins_balance from patient_payment_detail where detail_id = @d", "@d", details(1))))
-        Assert.Equal(50D, CDec(Scalar("select balance from patient_claims where claim_id = @c", "@c", claimId)))
-        Assert.Equal(50D, CDec(Scalar("select allocated_amt from insurance_payments where insurance_payment_id = @i", "@i", check)))
-        Assert.Equal(3, Enumerable.Range(1, t.Rows.Count - 1).Count(Function(r) CStr(t(r, "colType")) = "T"))
-        f.Close()
-    End Sub
-
-    ' Reverse with no transaction ticked (or none listed) reverses nothing and does not fail.
-    <Fact>
-    Public Sub ReverseWithNothingTickedChangesNothing()
-        Dim claimId As Integer = NewClaim(False, 65D)
-        Dim detail As Integer = DetailIds(claimId)(0)
-        Dim f As SchedulerBilling.ManageClaims = OpenForPatient(claimId)
-        Reverse(f, {})
-        Post(claimId, NewCheck(claimId), detail, #3/20/2024#, 50D, 15D, 0D)
-        f.GetType().GetMethod("PopulateTransactions", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {claimId, 0, 0})
-        Reverse(f, {})
+        ' The whole day: payment, write-off and the transfer to the patient come back; the claim reopens.
+        Reverse(f, {"03/20/2024"})
         Assert.Equal(2, Distributions(claimId))
-        Assert.Equal(0D, CDec(Scalar("select balance from patient_claims where claim_id = @c", "@c", claimId)))
+        Assert.Equal({65D, 0D}, {CDec(Scalar("select ins_balance from patient_payment_detail where detail_id = @d", "@d", details(0))),
+                                 CDec(Scalar("select pat_balance from patient_payment_detail where detail_id = @d", "@d", details(0)))})
+        Assert.Equal(65D, CDec(Scalar("select balance from patient_claims where claim_id = @c", "@c", claimId)))
+        Assert.Equal("Pending", Scalar("select status from patient_claims where claim_id = @c", "@c", claimId))
+        Assert.Equal(40D, CDec(Scalar("select allocated_amt from insurance_payments where insurance_payment_id = @i", "@i", check)))
+        Assert.Equal(2, Enumerable.Range(1, t.Rows.Count - 1).Count(Function(r) CStr(t(r, "colType")) = "T"))
         f.Close()
     End Sub
 
@@ -209,7 +187,7 @@ Public Class JobManageClaimsTests
         Dim report As DataTable = Nothing
         Answering(Sub() Click(f, "miTimelyReport_Click"), Function(text) DialogResult.OK,
             Sub(d)
-                report = CType(d.GetType().GetField("table", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), DataTable)
+                report = CType(Field(d, "table"), DataTable)
                 d.Close()
             End Sub)
         Assert.Equal({"PrimInsPayment", "Writeoff", "TransferToPatient"}, report.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Transaction"))).ToArray())

@@ -6,25 +6,16 @@ Imports Xunit
 
 Public Class JobPatientListsErrorCheckingTests
 
-    Private Shared Function NewId(ByVal table As String, ByVal key As String) As Integer
-        Return Melralin.Solutions.globals.swglobals.GetKey(table, key)
-    End Function
-
     Private Shared Function NewPatient(ByVal last As String, ByVal status As String) As Integer
-        Dim id As Integer = NewId("patient", "patient_id")
-        Scalar("insert into patient (patient_id, first_name, last_name, status) values (@id, 'Lee', @l, @s)", "@id", id, "@l", last, "@s", status)
-        Return id
+        Return AddRow("patient", "patient_id", "first_name, last_name, status", "Lee", last, status)
     End Function
 
     Private Shared Function NewCase(ByVal pat As Integer, ByVal ins As Object, ByVal desc As String, ByVal payType As Object, ByVal copay As Object, ByVal pct As Object) As Integer
-        Dim id As Integer = NewId("cases", "case_id")
-        Scalar("insert into cases (case_id, patient_id, case_description, insurance_id, pay_type, insur_copay, coverage_percent) values (@id, @p, @d, @i, @t, @c, @pc)",
-               "@id", id, "@p", pat, "@d", desc, "@i", ins, "@t", payType, "@c", copay, "@pc", pct)
-        Return id
+        Return AddRow("cases", "case_id", "patient_id, case_description, insurance_id, pay_type, insur_copay, coverage_percent", pat, desc, ins, If(payType, DBNull.Value), If(copay, DBNull.Value), If(pct, DBNull.Value))
     End Function
 
     Private Shared Sub NewVisit(ByVal pat As Integer, ByVal cs As Integer, ByVal daysAgo As Integer, ByVal diagnosed As Boolean, ByVal feeHistory As Boolean)
-        Dim v As Integer = NewId("visits", "visit_id")
+        Dim v As Integer = Melralin.Solutions.globals.swglobals.GetKey("visits", "visit_id")
         Scalar("insert into visits (visit_id, patient_id, case_id, visit_date) values (@id, @p, @c, current_date - @d)", "@id", v, "@p", pat, "@c", cs, "@d", daysAgo)
         If diagnosed Then Scalar("insert into phys_exam_diagnosis (visit_id, diagnostic_id, sequence_no) values (@v, 1, 1)", "@v", v)
         If feeHistory Then
@@ -34,7 +25,7 @@ Public Class JobPatientListsErrorCheckingTests
     End Sub
 
     Private Shared Function NewPayment(ByVal pat As Integer, ByVal cs As Integer, ByVal daysAgo As Integer, ByVal reversed As String) As Integer
-        Dim id As Integer = NewId("patient_payment", "payment_id")
+        Dim id As Integer = Melralin.Solutions.globals.swglobals.GetKey("patient_payment", "payment_id")
         Scalar("insert into patient_payment (payment_id, patient_id, case_id, payment_dt, reversed) values (@id, @p, @c, current_date - @d, @r)",
                "@id", id, "@p", pat, "@c", cs, "@d", daysAgo, "@r", If(reversed, CObj(DBNull.Value)))
         Return id
@@ -48,8 +39,7 @@ Public Class JobPatientListsErrorCheckingTests
         Click(f, "pbSearch_Click")
         Dim fg As C1FlexGrid = Member(Of C1FlexGrid)(f, "fgResults")
         Dim found As New List(Of String)
-        For r As Integer = 1 To fg.Rows.Count - 1
-            If Not lasts.Contains(CStr(fg(r, "colLastName"))) Then Continue For
+        For Each r As Integer In Enumerable.Range(1, fg.Rows.Count - 1).Where(Function(x) lasts.Contains(CStr(fg(x, "colLastName"))))
             found.Add(CStr(fg(r, "colLastName")) & "|" & String.Join("|", cols.Select(Function(c) Convert.ToString(fg(r, c), Globalization.CultureInfo.InvariantCulture))))
         Next
         Return found
@@ -58,9 +48,8 @@ Public Class JobPatientListsErrorCheckingTests
     <Fact>
     Public Sub EachListTypeReturnsItsRows()
         OpenProgram()
-        Dim n As String = NewId("patient", "patient_id").ToString
-        Dim ins As Integer = NewId("insurance", "insurance_id")
-        Scalar("insert into insurance (insurance_id, name) values (@id, @n)", "@id", ins, "@n", "Lists Ins " & n)
+        Dim n As String = Melralin.Solutions.globals.swglobals.GetKey("patient", "patient_id").ToString
+        Dim ins As Integer = AddRow("insurance", "insurance_id", "name", "Lists Ins " & n)
         Scalar("insert into diagnostic_codes (diagnostic_id, code, description) values (1, 'M54.5', 'Low back pain') on conflict do nothing")
         ' Visits: one without a diagnosis, one without fee history, one on a cash case, one too old.
         Dim nodx As Integer = NewPatient("Nodx" & n, "Active")

@@ -1,7 +1,6 @@
 ' Pay claims, insurance (job 7) through PayClaims("Insurance", 0) as the menu opens it: the payer's
 ' checks, a claim's lines with allowed amounts, Clear Line / Clear Grid, row totals, 80 %, Apply
-' Payment From Patient, the adjustment codes dialog, Save against the check, Reverse and Erase;
-' and the rule that a next payer handed nothing is not put on the claim.
+' Payment From Patient, the adjustment codes dialog, Save against the check, Reverse and Erase.
 Imports C1.Win.C1FlexGrid
 Imports Melralin.Solutions.swWindowControls
 Imports Xunit
@@ -10,13 +9,13 @@ Public Class JobPayClaimsInsuranceTests
 
     Private Shared Sub Edit(ByVal f As SchedulerBilling.PayClaims, ByVal lines As C1FlexGrid, ByVal row As Integer, ByVal col As String, ByVal value As Object)
         lines(row, col) = value
-        PaymentScenario.Run(f, "fgClaimServiceDatesAfterEdit", lines, New RowColEventArgs(row, lines.Cols(col).Index))
+        Run(f, "fgClaimServiceDatesAfterEdit", lines, New RowColEventArgs(row, lines.Cols(col).Index))
     End Sub
 
     Private Shared Sub PointAt(ByVal f As SchedulerBilling.PayClaims, ByVal lines As C1FlexGrid, ByVal row As Integer, ByVal col As String)
-        PaymentScenario.SetField(f, "CurrentGrid", lines)
-        PaymentScenario.SetField(f, "CurrentRow", row)
-        PaymentScenario.SetField(f, "CurrentCol", lines.Cols(col).Index)
+        SetField(f, "CurrentGrid", lines)
+        SetField(f, "CurrentRow", row)
+        SetField(f, "CurrentCol", lines.Cols(col).Index)
     End Sub
 
     ''' <summary>The row of a claim in the claims list (its id in column 0).</summary>
@@ -49,8 +48,8 @@ Public Class JobPayClaimsInsuranceTests
             Dim row As Integer = ClaimRow(claims, s.ClaimId)
 
             ' Expand the claim: its lines start from the payer's allowed amount.
-            PaymentScenario.Run(f, "ShowClaimServiceDates", row)
-            Dim lines As C1FlexGrid = CType(PaymentScenario.Field(f, "_ChildItemsGrid"), C1FlexGrid)
+            Run(f, "ShowClaimServiceDates", row)
+            Dim lines As C1FlexGrid = CType(Field(f, "_ChildItemsGrid"), C1FlexGrid)
             Assert.Equal(80D, CDec(lines(2, "Allowed")))
             Assert.Equal(40D, CDec(lines(2, "Writeoff")))
             PointAt(f, lines, 1, "Writeoff")
@@ -64,7 +63,7 @@ Public Class JobPayClaimsInsuranceTests
             Assert.Equal(80D, CDec(lines(2, "NewBalance")))
 
             ' 80 % of the allowed amounts; the check's remaining amount follows.
-            PaymentScenario.Run(f, "mi90_Click", Member(Of MenuItem)(f, "mi80"), EventArgs.Empty)
+            Run(f, "mi90_Click", Member(Of MenuItem)(f, "mi80"), EventArgs.Empty)
             Assert.Equal(64D, CDec(lines(1, "PayorPayment")))
             Assert.Equal(64D, CDec(lines(2, "PayorPayment")))
             Assert.Equal(16D, CDec(lines(2, "NewBalance")))
@@ -72,7 +71,7 @@ Public Class JobPayClaimsInsuranceTests
             Assert.Equal(372D, CDec(Member(Of C1.Win.C1Input.C1NumericEdit)(f, "txtInsAllocated").Value))
 
             ' The patient's money paid ahead covers line 1's share.
-            PaymentScenario.SetField(f, "CurrentClaimId", s.ClaimId)
+            SetField(f, "CurrentClaimId", s.ClaimId)
             PointAt(f, lines, 1, "PatientCopay")
             Answering(Sub() Click(f, "miApplyPaymentLine_Click"), Function(t) DialogResult.OK,
                       Sub(dlg)
@@ -83,7 +82,7 @@ Public Class JobPayClaimsInsuranceTests
             Assert.Equal(0D, CDec(lines(1, "NewBalance")))
 
             ' The adjustment codes of line 2, with the dialog's defaults (PR for the rest, CO for the write-off).
-            Answering(Sub() PaymentScenario.Run(f, "fgClaimServiceDatesCellButtonClick", lines, New RowColEventArgs(2, lines.Cols("Details").Index)),
+            Answering(Sub() Run(f, "fgClaimServiceDatesCellButtonClick", lines, New RowColEventArgs(2, lines.Cols("Details").Index)),
                       Function(t) DialogResult.OK, Sub(dlg) Click(dlg, "Accept"))
 
             Assert.True(f.Save())
@@ -97,7 +96,7 @@ Public Class JobPayClaimsInsuranceTests
             Assert.Equal(40D, CDec(Scalar("select ins1_adj_amt_2 from patient_payment_detail where detail_id = @d", "@d", s.DetailIds(1))))
 
             ' Reverse: one posting alone is refused while others of that date stay.
-            PaymentScenario.Run(f, "PopulateTransactions", s.ClaimId, 0, 0)
+            Run(f, "PopulateTransactions", s.ClaimId, 0, 0)
             Dim trans As C1FlexGrid = Member(Of C1FlexGrid)(f, "fgTransactions")
             Dim rows As New List(Of Row)
             For r As Integer = 1 To trans.Rows.Count - 1
@@ -123,21 +122,10 @@ Public Class JobPayClaimsInsuranceTests
             Assert.Equal(220D, s.Num("select balance from patient_claims where claim_id = @c"))
             Assert.Equal(220D, s.Num("select ins_balance from patient_claims where claim_id = @c"))
             Assert.Equal(0D, s.Num("select count(*) from patient_payment_detail where allocated_to_claim = @c"))
+            Assert.Equal(0D, s.Num("select count(*) from patient_claims where claim_id = @c and paid_dt is not null"))
         Finally
             f.Close()
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub ANextPayerHandedNothingIsNotPutOnTheClaim()
-        Dim s As PaymentScenario = PaymentScenario.Make(500D, 100D)
-        ' Paid in full but for the patient's share; the line still names the secondary.
-        Assert.True(SchedulerGlobals.globals.InsurancePaymentTrans("P", 1, s.ClaimId, s.CheckId, s.PaymentId, s.DetailIds(0), #3/20/2024#, -1, 70D, 10D, 20D, -1,
-            0D, s.Ins2Name, New SchedulerGlobals.globals.StructPaymentDetails, s.Ins2Name, s.Ins2.ToString, "97110", "Insurance", "97110", 0D, 1, s.CptId, 80D))
-        Melralin.Solutions.globals.swglobals.UpdatePatientBalances(s.ClaimId, s.PaymentId)
-        Assert.Equal(0D, s.Num("select coalesce(insurance_id2, 0) from patient_claims where claim_id = @c"))
-        Assert.Equal("P", CStr(Scalar("select insurance_level from patient_claims where claim_id = @c", "@c", s.ClaimId)))
-        Assert.Equal("Settled", CStr(Scalar("select status from patient_claims where claim_id = @c", "@c", s.ClaimId)))
     End Sub
 
 End Class

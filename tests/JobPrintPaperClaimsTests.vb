@@ -15,16 +15,16 @@ Public Class JobPrintPaperClaimsTests
         Return SchedulerGlobals.globals.FormatClaimNumberByLevel(CInt(Scalar("select patient_id from patient_claims where claim_id = @c", "@c", claimId)), 1, 2, "P")
     End Function
 
-    ''' <summary>The text shown in a PDF file's streams (the flattened fields are plain strings).</summary>
-    Private Shared Function PdfText(ByVal file As String) As String
+    ''' <summary>The strings shown in a PDF file's streams (the flattened fields are plain strings), in order.</summary>
+    Private Shared Function PdfText(ByVal file As String) As List(Of String)
         Dim reader As New PdfReader(file)
-        Dim text As New System.Text.StringBuilder
+        Dim content As New System.Text.StringBuilder
         For i As Integer = 1 To reader.XrefSize - 1
             Dim stream As PrStream = TryCast(reader.GetPdfObject(i), PrStream)
-            If stream IsNot Nothing Then text.Append(System.Text.Encoding.ASCII.GetString(PdfReader.GetStreamBytes(stream)))
+            If stream IsNot Nothing Then content.Append(System.Text.Encoding.ASCII.GetString(PdfReader.GetStreamBytes(stream)))
         Next
         reader.Close()
-        Return text.ToString()
+        Return System.Text.RegularExpressions.Regex.Matches(content.ToString(), "\(([^)]*)\)").Cast(Of System.Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToList()
     End Function
 
     ''' <summary>Runs the preview's Print with the given CMS1500Options action; returns the new file.</summary>
@@ -42,7 +42,7 @@ Public Class JobPrintPaperClaimsTests
 
     <Fact>
     Public Sub PrintPaperClaimsPreviewsFilledFormsAndSavesThemAsTextAndPdf()
-        Dim efile As Integer = NewClaim(True, 65D, 80D)
+        Dim efile As Integer = NewClaim(True, 65.5D, 80D)
         Dim paper As Integer = NewClaim(False, 70D)
         Dim f As New SchedulerBilling.SubmitPrintClaims()
         f.Show()
@@ -58,24 +58,32 @@ Public Class JobPrintPaperClaimsTests
 
         ' The preview: one flattened CMS-1500 page per claim, filled from the claim.
         Dim preview As SchedulerBilling.FormDataGenerator = Application.OpenForms.OfType(Of SchedulerBilling.FormDataGenerator)().Last()
-        Dim previewFile As String = CStr(GetType(SchedulerBilling.FormDataGenerator).GetField("tempFileName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(preview))
+        Dim previewFile As String = CStr(Field(preview, "tempFileName"))
         Dim pdf As New PdfReader(previewFile)
         Assert.Equal(2, pdf.NumberOfPages)
         Assert.Equal(0, pdf.AcroFields.Fields.Count)
         pdf.Close()
-        Dim shownText As String = PdfText(previewFile)
-        Assert.Contains("(" & ClaimNumber(efile) & ")", shownText)
-        Assert.Contains("(" & ClaimNumber(paper) & ")", shownText)
-        Assert.Contains("(PAPER MUTUAL)", shownText)
+        Dim shownText As List(Of String) = PdfText(previewFile)
+        Assert.Contains(ClaimNumber(efile), shownText)
+        Assert.Contains(ClaimNumber(paper), shownText)
+        Assert.Contains("PAPER MUTUAL", shownText)
+        Assert.Equal("50", shownText(shownText.IndexOf("   145") + 1))   ' the total's cents box
 
         ' Save To Disk: the text grid of both forms; Save To Disk As PDF: that text as a PDF.
-        Dim txt As String = IO.File.ReadAllText(SaveAs(preview, 2, ".txt"))
-        Assert.Contains(ClaimNumber(efile), txt)
-        Assert.Contains(ClaimNumber(paper), txt)
-        Assert.Contains(ChrW(12).ToString(), txt)
-        Dim asPdf As New PdfReader(SaveAs(preview, 4, ".pdf"))
-        Assert.Equal(2, asPdf.NumberOfPages)
-        asPdf.Close()
+        Dim before As String() = IO.Directory.GetFiles(swglobals.gCMS1500ExportPath)
+        Try
+            Dim txt As String = IO.File.ReadAllText(SaveAs(preview, 2, ".txt"))
+            Assert.Contains(ClaimNumber(efile), txt)
+            Assert.Contains(ClaimNumber(paper), txt)
+            Assert.Contains(ChrW(12).ToString(), txt)
+            Dim asPdf As New PdfReader(SaveAs(preview, 4, ".pdf"))
+            Assert.Equal(2, asPdf.NumberOfPages)
+            asPdf.Close()
+        Finally
+            For Each made As String In IO.Directory.GetFiles(swglobals.gCMS1500ExportPath).Except(before)
+                IO.File.Delete(made)
+            Next
+        End Try
 
         preview.Close()
         f.Close()
@@ -89,7 +97,7 @@ Public Class JobPrintPaperClaimsTests
         Dim preview As SchedulerBilling.FormDataGenerator = Nothing
         Dim shown As List(Of String) = Answering(Sub() preview = New SchedulerBilling.FormDataGenerator(1, New ArrayList From {claimId}), Function(text) DialogResult.OK)
         Assert.Equal({"An problem as occured when trying to gerenate Claim Data. One or more of the claims not have existing payments."}, shown.ToArray())
-        Dim previewFile As String = CStr(GetType(SchedulerBilling.FormDataGenerator).GetField("tempFileName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(preview))
+        Dim previewFile As String = CStr(Field(preview, "tempFileName"))
         Assert.Equal("", previewFile)   ' no preview file is made
         preview.Close()
     End Sub

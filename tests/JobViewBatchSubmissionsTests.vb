@@ -17,29 +17,33 @@ Public Class JobViewBatchSubmissionsTests
         Threading.Thread.Sleep(1100)   ' the To date keeps the time of day to the second
 
         Dim f As New SchedulerBilling.ViewBatchSubmissions()
-        f.Show()
-        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgClaimsList")
-        Dim row As Integer = Enumerable.Range(1, grid.Rows.Count - 1).Single(Function(r) CInt(grid(r, "Batch ID")) = batchId)
-        Assert.Equal(name, grid(row, "File Name"))
-        Assert.Equal(1, CInt(grid(row, "Total Claims")))
-
-        ' With no batch chosen, View opens nothing.
-        grid.Row = 0
         Dim opened As New List(Of Form)
-        Answering(Sub() Click(f, "pbViewFile_Click"), Function(text) DialogResult.OK, Sub(d) opened.Add(d))
-        Assert.Empty(opened)
-
         Dim claims As DataGridView = Nothing
         Dim fileText As String = Nothing
-        grid.Row = row
-        Answering(Sub() Click(f, "pbViewFile_Click"), Function(text) DialogResult.OK,
-            Sub(d)
-                opened.Add(d)
-                claims = d.Controls.OfType(Of DataGridView)().Single()
-                fileText = d.Controls.OfType(Of TextBox)().Single().Text
-                d.Close()
-            End Sub)
-        f.Close()
+        Try
+            f.Show()
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgClaimsList")
+            Dim row As Integer = Enumerable.Range(1, grid.Rows.Count - 1).Single(Function(r) CInt(grid(r, "Batch ID")) = batchId)
+            Assert.Equal(name, grid(row, "File Name"))
+            Assert.Equal(1, CInt(grid(row, "Total Claims")))
+
+            ' With no batch chosen, View opens nothing.
+            grid.Row = 0
+            Answering(Sub() Click(f, "pbViewFile_Click"), Function(text) DialogResult.OK, Sub(d) opened.Add(d))
+            Assert.Empty(opened)
+
+            grid.Row = row
+            Answering(Sub() Click(f, "pbViewFile_Click"), Function(text) DialogResult.OK,
+                Sub(d)
+                    opened.Add(d)
+                    claims = d.Controls.OfType(Of DataGridView)().Single()
+                    fileText = d.Controls.OfType(Of TextBox)().Single().Text
+                    d.Close()
+                End Sub)
+        Finally
+            f.Close()
+            JobSubmitClaimsTests.RemoveBatchFile(name)
+        End Try
         Assert.IsType(Of SchedulerBilling.RegenerateSubmissions)(opened.Single())
         Assert.Equal({claimId}, claims.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("claim_id").Value)).ToArray())
         Assert.Equal("Filed", claims.Rows(0).Cells("status").Value)

@@ -6,9 +6,7 @@ Imports Xunit
 
 Public Class SqlServerStandInTests
     Private Shared Function Open() As SqlConnection
-        Dim cs = Environment.GetEnvironmentVariable("BILLING_SQL")
-        If String.IsNullOrEmpty(cs) Then cs = "Data Source=127.0.0.1,14330;Initial Catalog=billing;User ID=sa;Password=x"
-        Dim c As New SqlConnection(cs)
+        Dim c As New SqlConnection(ConnectionString())
         c.Open()
         Return c
     End Function
