@@ -241,6 +241,8 @@ Partial Public Class PayClaims
         CurrentGrid = fg
         CurrentRow = fg.MouseRow
         CurrentCol = fg.MouseCol
+        ' The patient payment dialog shows the credits of this line's claim, not of the claim row last clicked.
+        If CurrentRow >= 1 AndAlso CurrentRow < fg.Rows.Count AndAlso Not fg.Rows(CurrentRow).IsNode AndAlso fg(CurrentRow, "ClaimId") IsNot Nothing Then CurrentClaimId = CInt(fg(CurrentRow, "ClaimId"))
         fg.ContextMenu = Nothing
         If e.Button <> MouseButtons.Right Or CurrentRow < 1 Or CurrentCol < 0 Then Exit Sub
         sColName = fg.Cols(CurrentCol).Name

@@ -26,8 +26,8 @@ Public Class UnverifiedPatients
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         ' Setting the index raises SelectedIndexChanged, so the mode block below runs afterwards
-        ' and has the last word on visibility and title.
-        cmbView.SelectedIndex = 0
+        ' and has the last word on visibility and title. Mode 2 opens on the Unverified view.
+        cmbView.SelectedIndex = If(mode = 2, 1, 0)
         cmbInsurance.LoadComboBox()
         If mode = 1 Then
             dtpFromDate.Visible = True

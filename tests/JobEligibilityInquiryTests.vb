@@ -31,7 +31,8 @@ Public Class JobEligibilityInquiryTests
 
         Dim f As New SchedulerBilling.UnverifiedPatients(2)
         f.Show()
-        Member(Of ComboBox)(f, "cmbView").SelectedIndex = 1
+        ' As the menu opens it (mode 2): on the Unverified view, with no dates.
+        Assert.Equal("Unverified Patients", Member(Of ComboBox)(f, "cmbView").Text)
         Click(f, "btSearch_Click")
         Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgPatientList")
         Dim rows As List(Of Integer) = Enumerable.Range(1, grid.Rows.Count - 1).Where(Function(r) {chosen(1), other(1)}.Contains(CInt(grid(r, "case_id")))).ToList()

@@ -61,7 +61,7 @@ Namespace Melralin.Solutions.chirowrite.patient
 
     ''' <summary>The patient's charges with what was paid on them and what is left.</summary>
     Public Class PatientFeeHistory
-        Inherits Form
+        Inherits Melralin.Solutions.swfrmStandard.swfrmStandard
 
         Private ReadOnly grid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
         Private ReadOnly lblBalance As New Label With {.Dock = DockStyle.Bottom, .Height = 24}
@@ -71,6 +71,8 @@ Namespace Melralin.Solutions.chirowrite.patient
             Size = New Size(900, 500)
             Controls.Add(grid)
             Controls.Add(lblBalance)
+            ' Docked last, the grid fills what the Close panel and the balance leave.
+            grid.BringToFront()
             Dim sql As String = "select b.payment_dt as service_date, d.cpt_code, c.description, c.units, c.total_amt as charge, " &
                 "coalesce(c.ins_payments, 0) + coalesce(c.pat_payments, 0) as paid, c.ins_balance, c.pat_balance, " &
                 "coalesce(c.ins_balance, 0) + coalesce(c.pat_balance, 0) as balance, b.reversed " &

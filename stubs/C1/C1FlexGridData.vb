@@ -207,7 +207,11 @@ Namespace C1.Win.C1FlexGrid
                 End Using
             End If
             Try
-                doc.Print()
+                If Type.GetType("Mono.Runtime") Is Nothing Then
+                    doc.Print()
+                Else
+                    C1.Win.C1Preview.C1PrintPreviewDialog.PrintImages(doc, C1.Win.C1Preview.C1PrintPreviewDialog.DrawPages(doc))
+                End If
             Catch ex As InvalidPrinterException
                 MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False

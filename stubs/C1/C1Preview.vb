@@ -55,23 +55,27 @@ Namespace C1.Win.C1Preview
                     _doc.Print()
                     Return
                 End If
-                ' Mono's printer graphics drops text drawn in a layout rectangle, so the page images shown are printed.
-                Dim n As Integer = 0
-                Using pd As New PrintDocument With {.DocumentName = _doc.DocumentName, .DefaultPageSettings = _doc.DefaultPageSettings}
-                    AddHandler pd.PrintPage, Sub(s, e)
-                                                 e.Graphics.DrawImage(_images(n), New Rectangle(Point.Empty, _images(n).Size))
-                                                 n += 1
-                                                 e.HasMorePages = n < _images.Count
-                                             End Sub
-                    pd.Print()
-                End Using
+                PrintImages(_doc, _images)
             Catch ex As InvalidPrinterException
                 MessageBox.Show(ex.Message, "Print", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
         End Sub
 
+        ''' <summary>Prints page images on the document's printer: Mono's printer graphics drops text drawn in a layout rectangle.</summary>
+        Friend Shared Sub PrintImages(doc As PrintDocument, images As List(Of Image))
+            Dim n As Integer = 0
+            Using pd As New PrintDocument With {.DocumentName = doc.DocumentName, .PrinterSettings = doc.PrinterSettings, .DefaultPageSettings = doc.DefaultPageSettings}
+                AddHandler pd.PrintPage, Sub(s, e)
+                                             e.Graphics.DrawImage(images(n), New Rectangle(Point.Empty, images(n).Size))
+                                             n += 1
+                                             e.HasMorePages = n < images.Count
+                                         End Sub
+                pd.Print()
+            End Using
+        End Sub
+
         ''' <summary>Runs the document's print events into page images (1/100 inch per pixel).</summary>
-        Private Shared Function DrawPages(doc As PrintDocument) As List(Of Image)
+        Friend Shared Function DrawPages(doc As PrintDocument) As List(Of Image)
             Dim ps As PageSettings = doc.DefaultPageSettings
             Dim size As PaperSize = Setting(ps, Function(p) p.PaperSize, "paperSize")
             Dim paper As New Size(size.Width, size.Height)
