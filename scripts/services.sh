@@ -70,7 +70,9 @@ start_ftp() {
 # start_printer: a PDF printer (CUPS-PDF, output in ~/PDF) for the print jobs.
 start_printer() {
   pgrep -x cupsd >/dev/null || cupsd
-  lpstat -p PDF >/dev/null 2>&1 || { lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E && lpadmin -d PDF; }
+  for i in $(seq 20); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.5; done
+  lpstat -p PDF >/dev/null 2>&1 || { lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E && lpadmin -d PDF; } ||
+    echo "no PDF printer: printing jobs will fail" >&2
 }
 
 start_services() {
