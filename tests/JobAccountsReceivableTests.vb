@@ -110,12 +110,7 @@ Public Class JobAccountsReceivableTests
             fee.Close()
 
             ' Print previews the selected tab's grid.
-            Dim previews As New List(Of String)
-            Answering(Sub() Click(f, "pbPrint_Click"), Function(t) DialogResult.OK, Sub(p)
-                                                                                    previews.Add(p.GetType().Name)
-                                                                                    p.Close()
-                                                                                End Sub)
-            Assert.Equal({"C1PrintPreviewDialog"}, previews)
+            Assert.Equal({"C1PrintPreviewDialog"}, DialogsOpenedBy(Sub() Click(f, "pbPrint_Click")))
         Finally
             f.Close()
         End Try

@@ -103,12 +103,7 @@ Public Class JobPatientListsErrorCheckingTests
             Assert.Equal({"Inactive" & n & "|NO PAY TYPE SET|NoType||"}, Run(f, "Patient insurance Pay Type/Copay check", "InActive Only", cols, all))
 
             ' Print previews the list.
-            Dim previews As New List(Of String)
-            Answering(Sub() Click(f, "pbPrint_Click"), Function(t) DialogResult.OK, Sub(p)
-                                                                                    previews.Add(p.GetType().Name)
-                                                                                    p.Close()
-                                                                                End Sub)
-            Assert.Equal({"C1PrintPreviewDialog"}, previews)
+            Assert.Equal({"C1PrintPreviewDialog"}, DialogsOpenedBy(Sub() Click(f, "pbPrint_Click")))
         Finally
             f.Close()
         End Try

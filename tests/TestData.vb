@@ -174,6 +174,16 @@ Friend Module TestData
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     ''' <summary>Calls a form's private handler (button click) as the button would.</summary>
+    ''' <summary>The type names of the dialogs the action opens, each closed at once.</summary>
+    Public Function DialogsOpenedBy(ByVal action As Action) As List(Of String)
+        Dim opened As New List(Of String)
+        Answering(action, Function(t) DialogResult.OK, Sub(d)
+                                                           opened.Add(d.GetType().Name)
+                                                           d.Close()
+                                                       End Sub)
+        Return opened
+    End Function
+
     Public Sub Click(ByVal form As Object, ByVal handler As String)
         Run(form, handler, Nothing, EventArgs.Empty)
     End Sub
