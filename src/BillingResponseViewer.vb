@@ -598,7 +598,7 @@ Public Class BillingResponseViewer
                         strInsuranceName = strIns
                         strInsuranceId = insurance_id2
                         strIns = GetInsuranceName(insurance_id2)
-                        copayamt = adjust_writeoff + deductamt
+                        copayamt = adjust_writeoff + Math.Max(deductamt, 0)
                     End If
                 ElseIf strInsLevel = "S" Then
                     If Not (insurance_id3 = 0) Then
@@ -606,7 +606,7 @@ Public Class BillingResponseViewer
                         strInsuranceName = strIns
                         strInsuranceId = insurance_id3
                         strIns = GetInsuranceName(insurance_id3)
-                        copayamt = adjust_writeoff + deductamt
+                        copayamt = adjust_writeoff + Math.Max(deductamt, 0)
                     End If
                 End If
                 ' And binds tighter than Or, so the non-empty strIns condition applies only to the

@@ -12,16 +12,16 @@ Public Class JobBillingResponsesTests
 
     ''' <summary>
     ''' A claim of two charges (120 and 80) and an 835 for it in the response folder, made from
-    ''' tests/data/remit_claim_000042X0001.835: claim number as the 837 sends it, a new check number.
-    ''' Returns {claim id, file name, check number}.
+    ''' tests/data/remit_claim_000042X0001.835: claim number as the 837 sends it, a new check number,
+    ''' the first line's patient share (a 20.00 deductible) as given. Returns {claim id, file name, check number}.
     ''' </summary>
-    Private Shared Function ClaimAndRemit() As String()
+    Private Shared Function ClaimAndRemit(Optional ByVal firstLinePatientShare As String = "CAS*PR*1*20.00") As String()
         Dim claimId As Integer = NewClaim(True, 120D, 80D)
         Dim claimNo As String = SchedulerGlobals.globals.FormatClaimNumberByLevel(CInt(Scalar("select patient_id from patient_claims where claim_id = @c", "@c", claimId)),
                                     CInt(Scalar("select patient_claim_no from patient_claims where claim_id = @c", "@c", claimId)), 2, "P")
         Dim check As String = "CHK" & claimId.ToString & "T" & DateTime.Now.ToString("HHmmss")
         Dim text As String = IO.File.ReadAllText(IO.Path.Combine(AppContext.BaseDirectory, "data", "remit_claim_000042X0001.835")) _
-            .Replace("000042X0001", claimNo).Replace("CHK20451", check).Replace("HC:98941*", "HC:98940*").Replace("HC:97140*", "HC:98941*")
+            .Replace("000042X0001", claimNo).Replace("CHK20451", check).Replace("HC:98941*", "HC:98940*").Replace("HC:97140*", "HC:98941*").Replace("CAS*PR*1*20.00", firstLinePatientShare)
         Dim name As String = "remit_" & check & ".835"
         IO.File.WriteAllText(IO.Path.Combine(Setting("electronic_response_path"), name), text)
         Return {claimId.ToString, name, check}
@@ -103,6 +103,29 @@ Public Class JobBillingResponsesTests
             f.Close()
             Assert.False(IO.File.Exists(IO.Path.Combine(Setting("electronic_response_path"), d(1))))
             Assert.True(IO.File.Exists(IO.Path.Combine(Setting("processed_edi835_path"), d(1))))
+        Finally
+            RemoveRemit(d(1))
+        End Try
+    End Sub
+
+    ' A co-insurance line with no deductible on a claim whose case has a second insurer hands its
+    ' whole co-insurance on to that insurer and leaves the patient nothing.
+    <Fact>
+    Public Sub ApplyPassesCoInsuranceWithoutDeductibleWholeToTheSecondInsurer()
+        Dim d As String() = ClaimAndRemit("CAS*PR*2*20.00")
+        Dim claimId As Integer = CInt(d(0))
+        Try
+            Dim second As Integer = AddRow("insurance", "insurance_id", "name, zip", "Second Payer", "60602")
+            Scalar("update cases set insurance_id2 = @i where case_id = (select p.case_id from patient_payment p join patient_claims_payments c on c.payment_id = p.payment_id where c.claim_id = @c)",
+                   "@i", second, "@c", claimId)
+            Dim f As SchedulerBilling.BillingResponses = OpenResponses()
+            Dim viewer As SchedulerBilling.BillingResponseViewer = OpenViewer(f, d(1))
+            LinkPayer(viewer, claimId)
+            Apply(viewer)
+            viewer.Close()
+            f.Close()
+            Assert.Equal({20D, 0D}, {CDec(Scalar("select d.ins_balance from patient_payment_detail d join patient_claims_payments c on c.payment_id = d.payment_id where c.claim_id = @c and d.amt = 120", "@c", claimId)),
+                CDec(Scalar("select d.pat_balance from patient_payment_detail d join patient_claims_payments c on c.payment_id = d.payment_id where c.claim_id = @c and d.amt = 120", "@c", claimId))})
         Finally
             RemoveRemit(d(1))
         End Try
