@@ -173,7 +173,6 @@ Friend Module TestData
     ' ---- a form's private members ----
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    ''' <summary>Calls a form's private handler (button click) as the button would.</summary>
     ''' <summary>The type names of the dialogs the action opens, each closed at once.</summary>
     Public Function DialogsOpenedBy(ByVal action As Action) As List(Of String)
         Dim opened As New List(Of String)
@@ -184,6 +183,7 @@ Friend Module TestData
         Return opened
     End Function
 
+    ''' <summary>Calls a form's private handler (button click) as the button would.</summary>
     Public Sub Click(ByVal form As Object, ByVal handler As String)
         Run(form, handler, Nothing, EventArgs.Empty)
     End Sub
