@@ -124,8 +124,8 @@ Public Class JobBillingResponsesTests
             Apply(viewer)
             viewer.Close()
             f.Close()
-            Assert.Equal({20D, 0D}, {CDec(Scalar("select d.ins_balance from patient_payment_detail d join patient_claims_payments c on c.payment_id = d.payment_id where c.claim_id = @c and d.amt = 120", "@c", claimId)),
-                CDec(Scalar("select d.pat_balance from patient_payment_detail d join patient_claims_payments c on c.payment_id = d.payment_id where c.claim_id = @c and d.amt = 120", "@c", claimId))})
+            Dim line As String = " from patient_payment_detail d join patient_claims_payments c on c.payment_id = d.payment_id where c.claim_id = @c and d.amt = 120"
+            Assert.Equal({20D, 0D}, {CDec(Scalar("select d.ins_balance" & line, "@c", claimId)), CDec(Scalar("select d.pat_balance" & line, "@c", claimId))})
         Finally
             RemoveRemit(d(1))
         End Try
