@@ -154,9 +154,8 @@ Public Class BillingResponses
 
                     For Each ediClaim As EDI_835_Parser.Claims In ediClaims
 
-                        ' CInt rounds the running total after each claim, so cents are lost. For
-                        ' example, two 10.40 charges give 10, then 20, shown as 20.00.
-                        chargedInt = CInt(chargedInt + ediClaim.ChargeAmt)
+                        ' The running total is kept as a Decimal, so cents are kept.
+                        chargedAmt = chargedAmt + ediClaim.ChargeAmt
                         totalPaid = totalPaid + ediClaim.PaidAmt
                         claimCount = claimCount + 1
                         ' Claims with PaidByCode "4" are counted as denied.
@@ -169,7 +168,7 @@ Public Class BillingResponses
 
                     ' Paid shows the sum of check amounts, not the per-claim paid amounts.
                     row("Paid") = Format(checkAmount, "###,##0.00")
-                    row("AmtCharged") = Format(chargedInt, "###,##0.00")
+                    row("AmtCharged") = Format(chargedAmt, "###,##0.00")
                     row("Claims") = claimCount
                     row("Denied") = deniedCount
                     row("Payer") = payer
@@ -198,7 +197,7 @@ Public Class BillingResponses
 
         Next
 
-        If cnt = 0 Then
+        If cnt <= 1 Then
             btArchive.Enabled = False
             btProcess.Enabled = False
             btPDF.Enabled = False
@@ -259,6 +258,10 @@ Public Class BillingResponses
 
     Public Sub MoveToProcessed()
 
+        If fgElectronicResponses.Row < 1 Then
+            Exit Sub
+        End If
+
         If fgElectronicResponses(fgElectronicResponses.Row, "Status") = "Unprocessed" Then
             If MessageBox.Show("This file is not processed. Do you want to archive it anyway?", "Warning", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
             Else
@@ -273,8 +276,14 @@ Public Class BillingResponses
 
             If Not File.Exists(fullSourceFile) Then
 
-                ' A missing source is replaced by an empty file, so the move still succeeds and
-                ' the row is hidden.
+                ' A missing source with an archived copy already present just hides the row.
+                If File.Exists(fullDestinationfile) Then
+                    fgElectronicResponses.Rows.Item(fgElectronicResponses.Row).Visible = False
+                    Exit Sub
+                End If
+
+                ' Otherwise a missing source is replaced by an empty file, so the move still
+                ' succeeds and the row is hidden.
                 Dim fs As FileStream = File.Create(fullSourceFile)
                 fs.Close()
 
