@@ -1,4 +1,5 @@
 Imports SchedulerGlobals.globals
+Imports System.Text.RegularExpressions
 
 Partial Public Class ClaimStructuredData
     ''' <summary>
@@ -46,7 +47,7 @@ Partial Public Class ClaimStructuredData
             End If
         End If
         sNewName = sNewName.Replace("D.C.", "")
-        sNewName = sNewName.Replace("DC", "")
+        sNewName = Regex.Replace(sNewName, "\bDC\b", "")
         sNewName = sNewName.Trim()
         Return sNewName
     End Function
