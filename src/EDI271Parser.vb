@@ -124,7 +124,7 @@ Public Class EDI271Parser
                     response.InsuredPolicyNo = response.InsuredPolicyNo.Replace("~", "")
                     response.insurance = SBORNMInfo.Replace("*", "")
                     response.insurance_id = SBORIDInfo.Replace("~", "")
-                    response.status = EB_ARR(5).Replace("*", "").Replace("~", "")
+                    response.status = If(EB_ARR.Count > 5, EB_ARR(5).Replace("*", "").Replace("~", ""), "")
 
                     Me.responses.Add(response)
                 End If
