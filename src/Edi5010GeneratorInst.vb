@@ -369,8 +369,7 @@ Public Class Edi5010GeneratorInst
 
     ''' <summary>
     ''' Every claim reuses this instance's fields. Values set only inside one branch keep the
-    ''' previous claim's value when that branch is not taken: the relation code,
-    ''' insurance_type_code, bAcceptAssignment, bReleaseFunds and AutoAccidentState.
+    ''' previous claim's value when that branch is not taken: AutoAccidentState.
     ''' </summary>
     Public Sub GetSubmissionData(ByVal claimsIds As ArrayList, ByVal claimData As ArrayList)
         Dim i As Integer = 0
@@ -441,6 +440,8 @@ Public Class Edi5010GeneratorInst
                 patient_relation_to_subscriber_code = "19"
             ElseIf dicForm.Item("relation_other").Text = "X" Then
                 patient_relation_to_subscriber_code = "G8"
+            Else
+                patient_relation_to_subscriber_code = ""
             End If
 
             insurance_prior_authorization = dicForm.Item("insur_prior_auth").Text
@@ -556,10 +557,12 @@ Public Class Edi5010GeneratorInst
             charge6_mod.Add(dicForm.Item("charge6_mod4").Text)
 
             patient_acct_num = dicForm.Item("patient_acct_num").Text
-            ' SBR05 is set only for Medicare non-primary claims; otherwise the field keeps its
-            ' earlier value.
+            ' SBR05 is set only for Medicare non-primary claims; otherwise the field is left
+            ' empty.
             If dicForm.Item("medicare").Text = "X" And dicForm.Item("claim_ins_level").Text <> "P" Then
                 insurance_type_code = dicForm.Item("med_ins_type_code").Text
+            Else
+                insurance_type_code = ""
             End If
             payer_type_code = dicForm.Item("payer_type_code").Text
             If dicForm.Item("is_rend_prov_person").Text = "Y" Then
@@ -607,9 +610,13 @@ Public Class Edi5010GeneratorInst
 
             If dicForm.Item("accept_assignment_y").Text = "X" Then
                 bAcceptAssignment = True
+            Else
+                bAcceptAssignment = False
             End If
             If dicForm.Item("release_funds").Text = "Y" Then
                 bReleaseFunds = True
+            Else
+                bReleaseFunds = False
             End If
             ' The accident flag is reset for each claim, but AutoAccidentState changes only when a
             ' new accident is marked.
@@ -646,6 +653,14 @@ Public Class Edi5010GeneratorInst
         Dim password_pad As String = password
         Dim application_sender_pad As String = application_sender_code
         Dim application_receiver_pad As String = application_receiver_code
+        While CharacterCount(user_name_pad) < 10
+            user_name_pad = user_name_pad & " "
+        End While
+
+        While CharacterCount(password_pad) < 10
+            password_pad = password_pad & " "
+        End While
+
         ' With no user name, the qualifier is 00 and ISA02 gets ten spaces, because the field
         ' keeps its fixed width even when empty. An empty string also counts as Nothing in this
         ' comparison.
@@ -654,7 +669,7 @@ Public Class Edi5010GeneratorInst
             authorization_code = ten_spaces
         Else
             authorization_code_qualifier_00_03 = "03"
-            authorization_code = user_name
+            authorization_code = user_name_pad
         End If
 
         ' The same rule applies to ISA03/ISA04 with the password.
@@ -663,7 +678,7 @@ Public Class Edi5010GeneratorInst
             SecurityInfo = ten_spaces
         Else
             security_info_qualifier_00_01 = "01"
-            SecurityInfo = password
+            SecurityInfo = password_pad
         End If
 
         ' ISA13 must be nine digits. The key is left-padded to eight digits and prefixed with "1",
@@ -676,14 +691,6 @@ Public Class Edi5010GeneratorInst
             End While
             batch_id_buffered_with_zeroes = "1" & batch_id_buffered_with_zeroes
         End If
-
-        While CharacterCount(user_name_pad) < 10
-            user_name_pad = user_name_pad & " "
-        End While
-
-        While CharacterCount(password_pad) < 10
-            password_pad = password_pad & " "
-        End While
 
         ' ISA06 and ISA08 are fixed at 15 characters. Shorter codes are right-padded with spaces;
         ' longer ones pass through uncut. GS02 and GS03 use the unpadded codes.
@@ -916,6 +923,8 @@ Public Class Edi5010GeneratorInst
         ins2GroupCode2 = Nothing
         ins2GroupCode3 = Nothing
         ins2GroupCode4 = Nothing
+        ins1AdjudicationDt = Nothing
+        ins2AdjudicationDt = Nothing
 
 
         Dim sql As String = "SELECT ins1_adj_reason_code_1, ins1_adj_reason_code_2, " & _
@@ -1254,7 +1263,7 @@ Public Class Edi5010GeneratorInst
         sPatient = "" & BREAK_LINE
         sPatient = sPatient & "HL*" & iLoopCount.ToString() & "*" & HL_parent_id_subs & "*23*0~" & BREAK_LINE
         ' The relation code set in GetSubmissionData: spouse 01, child 19, other G8. If no box was
-        ' marked, the previous claim's code is kept.
+        ' marked, the code is empty.
         sPatient = sPatient & "PAT*" & patient_relation_to_subscriber_code & "~" & BREAK_LINE
         sPatient = sPatient & "NM1*QC*1*" & patient_last_name & "*" & patient_first_name & "~" & BREAK_LINE
 
@@ -1354,7 +1363,7 @@ Public Class Edi5010GeneratorInst
         If bAutoAccident Then
             ' The accident state goes in as the fourth component after AA, as in "AA:::" followed
             ' by the state, and only when a state is known.
-            result = result & "CLM*" & patient_acct_num & "*" & charge_total.ToString & "." & charge_cents & "***" & TypeOfBill1 & ":A:" & TypeOfBill2 & "**A*Y*Y" & charge_disposition & "*" & y & "*Y" & PatientSigOnFile & "*AA"
+            result = result & "CLM*" & patient_acct_num & "*" & charge_total.ToString & "." & charge_cents & "***" & TypeOfBill1 & ":A:" & TypeOfBill2 & "**A*Y*Y*" & charge_disposition & "*" & y & "*Y" & PatientSigOnFile & "*AA"
             If AutoAccidentState <> "" Then
                 result &= ":::" & AutoAccidentState
             End If
@@ -1447,22 +1456,27 @@ Public Class Edi5010GeneratorInst
 
         result = result & "~"
 
-        ' Occurrence codes are sent only together with their dates. The closing "~" and the
-        ' segment count depend on occurrence 1 alone.
+        ' Occurrence codes are sent only together with their dates. The first one written opens
+        ' the HI segment; the closing "~" and the segment count follow when any was written.
+        Dim occ_sep As String = "HI*"
         If Not OccurenceCode1 = "" And Not OccurenceDt1 = "" Then
-            result = result & "HI*" & "BH:" & OccurenceCode1 & ":" & "D8" & ":" & OccurenceDt1
+            result = result & occ_sep & "BH:" & OccurenceCode1 & ":" & "D8" & ":" & OccurenceDt1
+            occ_sep = "*"
         End If
         If Not OccurenceCode2 = "" And Not OccurenceDt2 = "" Then
-            result = result & "*" & "BH:" & OccurenceCode2 & ":" & "D8" & ":" & OccurenceDt2
+            result = result & occ_sep & "BH:" & OccurenceCode2 & ":" & "D8" & ":" & OccurenceDt2
+            occ_sep = "*"
         End If
         If Not OccurenceCode3 = "" And Not OccurenceDt3 = "" Then
-            result = result & "*" & "BH:" & OccurenceCode3 & ":" & "D8" & ":" & OccurenceDt3
+            result = result & occ_sep & "BH:" & OccurenceCode3 & ":" & "D8" & ":" & OccurenceDt3
+            occ_sep = "*"
         End If
         If Not OccurenceCode4 = "" And Not OccurenceDt4 = "" Then
-            result = result & "*" & "BH:" & OccurenceCode4 & ":" & "D8" & ":" & OccurenceDt4
+            result = result & occ_sep & "BH:" & OccurenceCode4 & ":" & "D8" & ":" & OccurenceDt4
+            occ_sep = "*"
         End If
 
-        If Not OccurenceCode1 = "" And Not OccurenceDt1 = "" Then
+        If occ_sep = "*" Then
 
             result = result & "~"
             iSegmentCount += 1
@@ -1981,13 +1995,16 @@ Public Class Edi5010GeneratorInst
 
 
     ''' <summary>
-    ''' Reads every active clearinghouse and keeps the last row. Unlike GetHeaderData, it does not
-    ''' filter by ClearinghouseId.
+    ''' Reads the active clearinghouses and keeps the last row. Like GetHeaderData, it filters by
+    ''' ClearinghouseId when one is set.
     ''' </summary>
     Public Sub GetFTPCredentials()
         Dim sql As String = "SELECT a.ftp_user, a.ftp_password, a.ftp_port, a.ftp_site, a.ftp_remote_path, a.export_folder FROM clearinghouses a WHERE a.status = 'Active'"
+        If ClearinghouseId > 0 Then
+            sql &= " and a.clearinghouse_id = @ClearinghouseId"
+        End If
         Dim dr As SqlClient.SqlDataReader
-        dr = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, sql)
+        dr = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, sql, New SqlClient.SqlParameter("@ClearinghouseId", ClearinghouseId))
         Do While dr.Read
             sFTPUserName = swglobals.sNullToEmpty(dr.Item("ftp_user"))
             sFTPPassword = swglobals.sNullToEmpty(dr.Item("ftp_password"))
@@ -2179,6 +2196,7 @@ Public Class Edi5010GeneratorInst
 
                 previous_subscriber_insured_no = swglobals.sNullToEmpty(dr.Item("policy_no"))
                 previous_subscriber_group_no = swglobals.sNullToEmpty(dr.Item("group_no"))
+                previous_subscriber_group_name = swglobals.sNullToEmpty(dr.Item("group_name"))
             Loop
             dr.Close()
 
@@ -2314,11 +2332,12 @@ Public Class Edi5010GeneratorInst
     End Sub
 
     ''' <summary>
-    ''' UsePayToAddress is only ever set to "Y". Once one provider in a batch uses a pay-to address,
-    ''' later claims keep it, along with that provider's address, unless their own row also sets it.
+    ''' UsePayToAddress is cleared for each claim and set to "Y" only when that claim's provider row
+    ''' asks for a pay-to address.
     ''' </summary>
     Private Sub GetPayToAddress()
         Dim sql As String = "select address1, address2, city, state, zip, pay_to_address_in_efile, revenue_code, type_of_bill_2 from providers where provider_id = " & SqlId(ProviderId)
+        UsePayToAddress = ""
         Dim dr As SqlClient.SqlDataReader
         dr = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, sql)
         Do While dr.Read
