@@ -768,7 +768,7 @@ Public Class FormDataGenerator
                     If Not tDoc.AcroForm.Fields.Item("InsCompanyCityStateZip") Is Nothing Then CType(tDoc.AcroForm.Fields.Item("InsCompanyCityStateZip"), PDFEdit).Text = dic("insurance_city_st").Text
 
                     ' With remove_addr2_blank set, the PDF moves city/state/zip onto the second
-                    ' address line only when address2 is empty. dic is rewritten either way:
+                    ' address line only when address2 is empty. dic is rewritten in that case too:
                     ' insurance_address2 becomes the city line and insurance_city_st becomes
                     ' empty. Later pages of the same claim read those rewritten values, as does
                     ' the text output. From page 2 on, the PDF therefore shows the city line in
@@ -783,13 +783,13 @@ Public Class FormDataGenerator
                             End If
 
                             oFormFieldProps = New globals.FormFieldProps
-                            If dic.TryGetValue("insurance_address2", oFormFieldProps) Then
+                            If sInsAddress2 = "" AndAlso dic.TryGetValue("insurance_address2", oFormFieldProps) Then
                                 oFormFieldProps.Text = dic("insurance_city_st").Text 'If remove_addr2_blank flag had Y then add insurance_city_st to addr2 and clear city_st line
                                 dic("insurance_address2") = oFormFieldProps
                             End If
 
                             oFormFieldProps = New globals.FormFieldProps
-                            If dic.TryGetValue("insurance_city_st", oFormFieldProps) Then
+                            If sInsAddress2 = "" AndAlso dic.TryGetValue("insurance_city_st", oFormFieldProps) Then
                                 oFormFieldProps.Text = ""
                                 dic("insurance_city_st") = oFormFieldProps
                             End If
@@ -866,7 +866,7 @@ Public Class FormDataGenerator
     Public Function ReturnPhoneAreaCode(ByVal phoneNum As String) As String
         If phoneNum <> "" Then
             Dim phone As String = ""
-            phone = IIf(phoneNum.Length > 7, phoneNum.Substring(0, 3), phoneNum)
+            phone = If(phoneNum.Length > 7, phoneNum.Substring(0, 3), phoneNum)
 
             phone = phone.TrimStart(New Char() {}).TrimEnd(New Char() {}) 'remove leading and trailing spaces from phone
             Return phone
@@ -881,7 +881,7 @@ Public Class FormDataGenerator
     Public Function ReturnPhoneNumberNoAreaCode(ByVal phoneNum As String) As String
         If phoneNum <> "" Then
             Dim phone As String = ""
-            phone = IIf(phoneNum.Length > 7, phoneNum.Substring(3), phoneNum)
+            phone = If(phoneNum.Length > 7, phoneNum.Substring(3), phoneNum)
 
             phone = phone.TrimStart(New Char() {}).TrimEnd(New Char() {}) 'remove leading and trailing spaces from phone
             Return phone
@@ -1085,6 +1085,8 @@ Public Class FormDataGenerator
                 MessageBox.Show("File saved successfully!")
 
             Catch ex As Exception
+                GeneratePDFFile = False
+                MessageBox.Show("The PDF file could not be saved: " & ex.Message)
             End Try
         Else
             ' GetBytes adds no byte-order mark, so the text file is UTF-8 without one.
@@ -1107,6 +1109,8 @@ Public Class FormDataGenerator
                     GenerateTxtFile = False 'To reset the value if it was set to yes from the previevr we should reset it for the next time.
                     MessageBox.Show("File saved successfully!")
                 Catch ex As Exception
+                    GenerateTxtFile = False
+                    MessageBox.Show("The text file could not be saved: " & ex.Message)
                 End Try
             Else
                 fstream.Position = 0
@@ -1140,6 +1144,16 @@ Public Class FormDataGenerator
 
                 If dlg.ShowDialog = DialogResult.OK Then
                     pdoc.PrinterSettings = dlg.PrinterSettings
+
+                    If pdoc.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.SomePages Then
+                        Dim sRangeString As String = ""
+                        For p As Integer = Math.Max(pdoc.PrinterSettings.FromPage, 1) To Math.Min(pdoc.PrinterSettings.ToPage, aDataString.Count)
+                            If sRangeString <> "" Then sRangeString += vbNewLine & Chr(12) & vbNewLine
+                            sRangeString += CType(aDataString(p - 1), FormData).FormattedStringData
+                        Next
+                        fileToPrint.Close()
+                        fileToPrint = New StreamReader(New MemoryStream(System.Text.Encoding.UTF8.GetBytes(sRangeString)), System.Text.Encoding.UTF8)
+                    End If
 
                     If gSystemDebugLevel <> 0 Then
                         Dim pset As System.Drawing.Printing.PrinterSettings = pdoc.PrinterSettings
@@ -1358,13 +1372,13 @@ saveToDiskPDFFile:
 
             Try
                 If File.Exists(tempFileName) Then
-                    ' OverwritePrompt is passed as the overwrite flag. Copy errors are ignored
-                    ' without a message, and nothing happens if the preview file is missing.
+                    ' OverwritePrompt is passed as the overwrite flag. Copy errors are shown in a
+                    ' message, and nothing happens if the preview file is missing.
                     Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(tempFileName, saveFileDialog1.FileName, saveFileDialog1.OverwritePrompt)
                 End If
 
             Catch exp As Exception
-
+                MessageBox.Show("The PDF file could not be saved: " & exp.Message)
             End Try
         End If
     End Sub
