@@ -460,6 +460,7 @@ Public Class GenerateClaims
         Dim sNumberOfItems As String
         Dim sSql As String
         Dim iPaymentId As Integer
+        Dim dItems As Decimal
 
         Dim f As New melralin.solutions.globals.StatusMessage("Claims Processing Started...may take several minutes.")
 
@@ -492,16 +493,20 @@ Public Class GenerateClaims
                         dbHelper.ExecuteNonQuery(gDBConnection1, CommandType.Text, sSql)
                         iHoldVisit = iItemId
                     End If
-                    ' ItemCount must hold a number, or Decimal.Parse throws. It is parsed and
+                    ' A blank or non-numeric ItemCount counts as 1, as in the search. It is parsed and
                     ' written back with the invariant culture so the units value always reaches
                     ' the SQL text with a "." separator, whatever the machine's locale.
-                    sNumberOfItems = Decimal.Parse(CType(fgPendingCharges(iRow, "ItemCount"), String), System.Globalization.NumberStyles.Number, System.Globalization.CultureInfo.InvariantCulture).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    If Decimal.TryParse(CType(fgPendingCharges(iRow, "ItemCount"), String), System.Globalization.NumberStyles.Number, System.Globalization.CultureInfo.InvariantCulture, dItems) Then
+                        sNumberOfItems = dItems.ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    Else
+                        sNumberOfItems = "1"
+                    End If
                     ' In visit mode, column 1 holds cpt_code_id.
                     iCptCodeId = CType(fgPendingCharges(iRow, 1), Integer)
                     dAmt = CType(fgPendingCharges(iRow, "Amt"), Decimal)
                     dChargeAmt = CType(fgPendingCharges(iRow, "ChargeAmt"), Decimal)
                     sSql = "insert into patient_payment_detail (payment_id, cpt_code_id, units, amt, total_amt, description, create_employee_id, row_version, create_dt, pat_balance,ins_balance,pat_due_amt,ins_due_amt,pat_percent,ins_percent,fixed_due_amt,fixed_balance,orig_ins_due_amt ) values ("
-                    sSql &= iPaymentId.ToString & ", " & iCptCodeId.ToString & "," & sNumberOfItems & ", " & dAmt.ToString & "," & dChargeAmt.ToString & ", null, "
+                    sSql &= iPaymentId.ToString & ", " & iCptCodeId.ToString & "," & sNumberOfItems & ", " & dAmt.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & dChargeAmt.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", null, "
                     sSql &= gnEmployeeId.ToString & ", 1, dbo.offsetdate(" & gTimeOffset.ToString & ") "
                     ' Column order is pat_balance, ins_balance, pat_due_amt, ins_due_amt,
                     ' pat_percent, ins_percent, fixed_due_amt, fixed_balance, orig_ins_due_amt.
@@ -509,19 +514,18 @@ Public Class GenerateClaims
                     ' charge,0,charge,0,0,0,0,0,0. For a claim, insurance carries it:
                     ' 0,charge,0,charge,0,0,0,0,charge.
                     If _CreateFeeHistoryOnly Then
-                        sSql &= "," & dChargeAmt.ToString & ",0," & dChargeAmt.ToString & ",0"
+                        sSql &= "," & dChargeAmt.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0," & dChargeAmt.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0"
                         sSql &= ",0,0,0,0,0 "
                     Else
-                        sSql &= ",0," & dChargeAmt.ToString & ",0," & dChargeAmt.ToString
-                        sSql &= ",0,0,0,0," & dChargeAmt.ToString
+                        sSql &= ",0," & dChargeAmt.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0," & dChargeAmt.ToString(System.Globalization.CultureInfo.InvariantCulture)
+                        sSql &= ",0,0,0,0," & dChargeAmt.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     End If
                     sSql &= ")"
-                    dbHelper.ExecuteNonQuery(gDBConnection1, CommandType.Text, sSql)
 
-                    ' This must run right after the detail insert and on the same connection.
-                    ' SCOPE_IDENTITY then returns the new detail row's id, and those ids are
+                    ' The select runs in the same batch as the detail insert, so
+                    ' SCOPE_IDENTITY returns the new detail row's id, and those ids are
                     ' collected in AList.
-                    sSql = "select cast(scope_identity() as int)"
+                    sSql &= "; select cast(scope_identity() as int)"
                     dr = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, sSql)
                     If dr.Read Then
                         iWork = intNullToEmpty(dr(0))
