@@ -236,6 +236,7 @@ Public Class InsurancePayment
             AuditInsert(Me.ZScreenId, 0, 0, 0, "Delete insurance payment", sAuditStr, "insurance_payments", "", "D")
 
         Catch ex As Exception
+            MessageBox.Show("The insurance payment could not be deleted: " & ex.Message, "Delete Insurance Payment", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
@@ -288,6 +289,7 @@ Public Class InsurancePayment
             myReader.Close()
 
         Catch ex As Exception
+            MessageBox.Show("The payment notes could not be loaded: " & ex.Message, "Insurance Payment Notes", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
 
