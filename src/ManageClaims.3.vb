@@ -35,7 +35,7 @@ Partial Public Class ManageClaims
         Dim aClaims As ArrayList = New ArrayList
         ' This starts at 1 to skip the header. Column 0 of each claim row holds the claim id.
         Do While i < fgClaimsList.Rows.Count()
-            aClaims.Add(fgClaimsList.Item(i, 0))
+            If fgClaimsList.Item(i, 0) IsNot Nothing Then aClaims.Add(fgClaimsList.Item(i, 0))
             i += 1
         Loop
         SchedulerGlobals.globals.ValidateClaims(aClaims)
@@ -259,6 +259,7 @@ Partial Public Class ManageClaims
         ' The check only ever sets this flag to False. If no patient_claims row matches, it stays
         ' True and the delete goes ahead.
         Dim bCanRemoveClaim As Boolean = True
+        If fgClaimsList.Item(fgClaimsList.Row, 0) Is Nothing Then Exit Sub
         If MessageBox.Show("Are you sure you want to remove this claim for: " & fgClaimsList.Item(fgClaimsList.Row, 6).ToString() & ".  Only Pending claims can be removed",
                            "Remove Validation",
                            MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
