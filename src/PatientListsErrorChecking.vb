@@ -262,6 +262,8 @@ Public Class PatientListsErrorChecking
             ' Only the pay type check shows the extra case and insurance columns.
             If cmbListType.Text = "Patient insurance Pay Type/Copay check" Then
                 .PrintParameters.PrintDocument.DefaultPageSettings.Landscape = True
+            Else
+                .PrintParameters.PrintDocument.DefaultPageSettings.Landscape = False
             End If
             ' The header is split on tabs into left, centre and right. The empty left part puts
             ' the list name in the centre and the date on the right.
@@ -289,6 +291,7 @@ Public Class PatientListsErrorChecking
             pd.PrintPreviewControl.ToolBars.Zoom.ZoomTool.Visible = False
 
             pd.ShowDialog()
+            pd.Dispose()
 
 
         End With
