@@ -339,15 +339,15 @@ Partial Public Class PayClaims
         dec_TotalAmount = decNullToZero(objDataRd("total_amt"))
         dec_InsPayments = decNullToZero(objDataRd("ins_payments")) + decNullToZero(objDataRd("det_ins_payments"))
         dec_WriteOff = decNullToZero(objDataRd("adjust_writeoff")) + decNullToZero(objDataRd("det_adjust_writeoff"))
-        dec_PatientPmts = decNullToZero(objDataRd("pat_payments_clm"))
+        dec_PatientPmts = decNullToZero(objDataRd("pat_payments")) + decNullToZero(objDataRd("det_pat_payments"))
         dec_CurrentBalance = decNullToZero(objDataRd("pat_balance"))
         dctr = decNullToZero(objDataRd("writeoff")) + decNullToZero(objDataRd("det_writeoff"))
 
         oChildRow.Item("TotalAmount") = dec_TotalAmount
         ' The balance subtracts header and detail insurance payments, both write-off kinds and the
-        ' claim-level patient payments. For example, total 200, insurance 120, adjustment
-        ' write-off 30, patient 20 and write-off 10 leave 20. The patient figure is claim-wide, so
-        ' the same amount is taken from every payment row.
+        ' payment's header and detail patient payments. For example, total 200, insurance 120, adjustment
+        ' write-off 30, patient 20 and write-off 10 leave 20. The patient figure belongs to this
+        ' payment row only.
         oChildRow.Item("CurrentBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
         oChildRow.Item("NewBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
 
