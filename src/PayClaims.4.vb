@@ -134,6 +134,7 @@ Partial Public Class PayClaims
        If fgServiceDates(fgRow, "PayorPayment") <> Nothing Then AmountPaid = CType(fgServiceDates(fgRow, "PayorPayment"), Decimal)
        If fgServiceDates(fgRow, "PatientCoInsurance") <> Nothing Then CoInsurance = CType(fgServiceDates(fgRow, "PatientCoInsurance"), Decimal)
        If fgServiceDates(fgRow, "PatientResp") <> Nothing Then
+           PatientResp = CType(fgServiceDates(fgRow, "PatientResp"), Decimal)
        End If
        If fgServiceDates(fgRow, "PatientCopay") <> Nothing Then Copay = CType(fgServiceDates(fgRow, "PatientCopay"), Decimal)
        If fgServiceDates(fgRow, "PatientDeduct") <> Nothing Then Deductible = CType(fgServiceDates(fgRow, "PatientDeduct"), Decimal)
@@ -276,6 +277,8 @@ Partial Public Class PayClaims
        AddHandler AdjustmentEntry.ReturnPaymentDetails, AddressOf PaymentDetailsReturn
        melralin.solutions.globals.swglobals.CenterMdiWindow(AdjustmentEntry)
        AdjustmentEntry.ShowDialog()
+       RemoveHandler AdjustmentEntry.ReturnPaymentDetails, AddressOf PaymentDetailsReturn
+       AdjustmentEntry.Dispose()
    End Sub
 
   End Class
