@@ -39,12 +39,11 @@ Public Class ViewBatchSubmissions
         sSQL &= " from submitted_edi_file h "
         ' With the box unchecked, no WHERE clause is added and every batch is listed.
         If cbUseDates.Checked Then
-            sSQL &= "where h.create_dt between @FromDate and @ToDate "
+            sSQL &= "where h.create_dt >= @FromDate and h.create_dt < @ToDate "
             params.Add(New SqlClient.SqlParameter("@FromDate", dtpFromDate.Value.Date))
-            ' The upper bound keeps the picker's time of day and drops only sub-second ticks,
-            ' while the lower bound is cut to midnight; for example, 14:30:12.750 becomes
-            ' 14:30:12. BETWEEN includes both ends.
-            params.Add(New SqlClient.SqlParameter("@ToDate", dtpToDate.Value.AddTicks(-(dtpToDate.Value.Ticks Mod TimeSpan.TicksPerSecond))))
+            ' Both bounds are cut to midnight; the upper bound is the midnight after the To date
+            ' and is excluded, so the whole To date is included.
+            params.Add(New SqlClient.SqlParameter("@ToDate", dtpToDate.Value.Date.AddDays(1)))
         End If
 
         sSQL &= " order by h.create_dt "
