@@ -579,6 +579,8 @@ Public Class Edi5010Generator
             ' The Medicare type code is set only on non-primary claims and goes into SBR05.
             If OneClaim("medicare").Text = "X" And OneClaim("claim_ins_level").Text <> "P" Then
                 insurance_type_code = OneClaim("med_ins_type_code").Text
+            Else
+                insurance_type_code = ""
             End If
 
             payer_type_code = OneClaim("payer_type_code").Text
@@ -680,6 +682,17 @@ Public Class Edi5010Generator
         Dim sISA07 As String
         Dim sISA08 As String
 
+        ' ISA elements are fixed-width, so shorter values are right-padded with spaces while
+        ' longer values are not cut. If no active clearinghouse row was read, these strings are
+        ' still Nothing and CharacterCount throws.
+        While CharacterCount(UN) < 10
+            UN &= " "
+        End While
+
+        While CharacterCount(PWD) < 10
+            PWD &= " "
+        End While
+
         ' A blank user name sends qualifier 00 with ten spaces, since the ISA element is fixed at
         ' ten characters. Otherwise qualifier 03 is sent with the stored value. When compared with
         ' Nothing, an empty string counts as blank too.
@@ -688,7 +701,7 @@ Public Class Edi5010Generator
             sISA06 = ten_spaces
         Else
             sISA05 = "03"
-            sISA06 = user_name
+            sISA06 = UN
         End If
 
         If password = Nothing Then
@@ -696,7 +709,7 @@ Public Class Edi5010Generator
             sISA08 = ten_spaces
         Else
             sISA07 = "01"
-            sISA08 = password
+            sISA08 = PWD
         End If
 
         ' Shapes the control number from the key. Key 57 is padded to "00000057" and prefixed with
@@ -709,17 +722,6 @@ Public Class Edi5010Generator
 
             batch_id_buffered_with_zeroes = "1" & batch_id_buffered_with_zeroes
         End If
-
-        ' ISA elements are fixed-width, so shorter values are right-padded with spaces while
-        ' longer values are not cut. If no active clearinghouse row was read, these strings are
-        ' still Nothing and CharacterCount throws.
-        While CharacterCount(UN) < 10
-            UN &= " "
-        End While
-
-        While CharacterCount(PWD) < 10
-            PWD &= " "
-        End While
 
         ' Sender and receiver IDs are padded to fifteen characters for the ISA only. SNDR and RCVR
         ' are copies, so GS and later segments still see the unpadded codes.
@@ -925,8 +927,8 @@ Public Class Edi5010Generator
 
                 ' GetReasonCode writes into the ins1/ins2 fields through ByRef, and AddReasons
                 ' reads those same fields. The two calls must therefore stay together and in this
-                ' order for each line. GetReasonCode clears the codes and amounts first so one
-                ' line's adjustments are not sent with the next.
+                ' order for each line. GetReasonCode clears the codes, amounts and dates first so
+                ' one line's adjustments are not sent with the next.
                 If insurance_level <> "P" Then
                     GetReasonCode(aFormFields("charge_cpt" & i.ToString()).PaymentId, _
                                   aFormFields("charge_cpt" & i.ToString()).PaymentDetailId, _
@@ -1038,6 +1040,8 @@ Public Class Edi5010Generator
         ins2GroupCode2 = Nothing
         ins2GroupCode3 = Nothing
         ins2GroupCode4 = Nothing
+        ins1AdjudicationDt = Nothing
+        ins2AdjudicationDt = Nothing
 
         Dim dr As SqlDataReader
         Dim sql As String = "SELECT ins1_adj_reason_code_1, ins1_adj_reason_code_2, " & _
@@ -2193,15 +2197,16 @@ Public Class Edi5010Generator
 
     End Function
     ''' <summary>
-    ''' Reads every active clearinghouse without the ClearinghouseId filter; the last row read
-    ''' supplies the FTP settings.
+    ''' Reads the active clearinghouses, only the one with ClearinghouseId when it is set; the last
+    ''' row read supplies the FTP settings.
     ''' </summary>
     Public Sub GetFTPCredentials()
         Dim dr As SqlDataReader
         Dim sql As String = "SELECT a.ftp_user, a.ftp_password, a.ftp_port, " & _
                                         "a.ftp_site, a.ftp_remote_path, a.export_folder FROM clearinghouses a " & _
                                         "WHERE a.status = 'Active'"
-        dr = swdb.dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, sql)
+        If Me.ClearinghouseId > 0 Then sql &= " and a.clearinghouse_id = @ClearinghouseId"
+        dr = swdb.dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, sql, New SqlParameter("@ClearinghouseId", Me.ClearinghouseId))
 
         While dr.Read()
             Me.sFTPHostName = sNullToEmpty(dr("ftp_site"))
@@ -2417,6 +2422,7 @@ Public Class Edi5010Generator
                 previous_subscriber_zip = sNullToEmpty(dr("zip"))
                 previous_subscriber_insured_no = sNullToEmpty(dr("policy_no"))
                 previous_subscriber_group_no = sNullToEmpty(dr("group_no"))
+                previous_subscriber_group_name = sNullToEmpty(dr("group_name"))
             End While
             dr.Close()
 
@@ -2566,6 +2572,7 @@ Public Class Edi5010Generator
         Dim dr As SqlDataReader
         Dim sql As String = "select address1, address2, city, state, zip, pay_to_address_in_efile " & _
                             "from providers where provider_id = " & Me.ProviderId
+        Me.UsePayToAddress = ""
         dr = swdb.dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, sql)
 
         While dr.Read()
