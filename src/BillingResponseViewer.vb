@@ -1058,7 +1058,8 @@ Public Class BillingResponseViewer
         Next
     End Sub
     ''' <summary>
-    ''' A missing source is created empty so the move can proceed. An existing destination is
+    ''' A missing source with an archived copy already present leaves that copy alone. Otherwise a
+    ''' missing source is created empty so the move can proceed. An existing destination is
     ''' deleted first, because File.Move throws when the target exists.
     ''' </summary>
     Public Sub MoveToProcessed()
@@ -1069,6 +1070,7 @@ Public Class BillingResponseViewer
             'Delete the file if it already exists
             'Move the file
             If Not File.Exists(strSourceFilePathAndName) Then
+                If File.Exists(strDestinationFilePathAndName) Then Exit Sub
                 objfil = File.Create(strSourceFilePathAndName)
                 objfil.Close()
             End If

@@ -95,9 +95,14 @@ Public Class Insurance_Verification_Responses
         Dim file_path As String = electronic_response_path & "\" & fgFileList(fgFileList.Row(), "Response File").ToString
         Dim moved_file_path As String = Me.moveToFolder & "\" & fgFileList(fgFileList.Row(), "Response File").ToString
         Try
-            ' An empty file is created when the source is gone, so the move below always has a
-            ' source to take.
+            ' When the source is gone, an archived copy already present is kept and the list is
+            ' refreshed; otherwise an empty file is created, so the move below has a source to take.
             If Not File.Exists(file_path) Then
+                If File.Exists(moved_file_path) Then
+                    Me.fgFileList.Rows.Count = 1
+                    Me.PopulateFile()
+                    Exit Sub
+                End If
                 Dim myFile As FileStream = File.Create(file_path)
                 myFile.Close()
             End If
