@@ -96,13 +96,18 @@ Public Class JobBillingResponsesTests
             f.Close()
 
             ' Listed again it shows Completed; Archive moves it to the processed folder without asking.
+            ' Archive in a second screen that lists it too leaves the archived file whole.
             f = OpenResponses()
+            Dim again As SchedulerBilling.BillingResponses = OpenResponses()
             Assert.Equal("Completed", CStr(Member(Of C1FlexGrid)(f, "fgElectronicResponses")(FileRow(f, d(1)), "Status")))
             Member(Of C1FlexGrid)(f, "fgElectronicResponses").Row = FileRow(f, d(1))
             Assert.Empty(Answering(Sub() Click(f, "btArchive_Click"), Function(text) DialogResult.No))
             f.Close()
+            Member(Of C1FlexGrid)(again, "fgElectronicResponses").Row = FileRow(again, d(1))
+            Assert.Empty(Answering(Sub() Click(again, "btArchive_Click"), Function(text) DialogResult.No))
+            again.Close()
             Assert.False(IO.File.Exists(IO.Path.Combine(Setting("electronic_response_path"), d(1))))
-            Assert.True(IO.File.Exists(IO.Path.Combine(Setting("processed_edi835_path"), d(1))))
+            Assert.Contains(d(2), IO.File.ReadAllText(IO.Path.Combine(Setting("processed_edi835_path"), d(1))))
         Finally
             RemoveRemit(d(1))
         End Try

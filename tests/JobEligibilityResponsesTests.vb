@@ -8,10 +8,11 @@ Public Class JobEligibilityResponsesTests
         OpenProgram()
     End Sub
 
-    ''' <summary>tests/data/eligibility_two_patients.271 put in the 271 folder under a new name.</summary>
-    Private Shared Function Put271() As String
+    ''' <summary>tests/data/eligibility_two_patients.271 put in the 271 folder under a new name, the second patient's coverage segment as given.</summary>
+    Private Shared Function Put271(Optional ByVal secondCoverage As String = "EB*1**30**BETA SILVER HMO~") As String
         Dim name As String = "elig_" & Guid.NewGuid().ToString("N") & ".271"
-        IO.File.Copy(IO.Path.Combine(AppContext.BaseDirectory, "data", "eligibility_two_patients.271"), IO.Path.Combine(Setting("edi270_processed_path"), name))
+        IO.File.WriteAllText(IO.Path.Combine(Setting("edi270_processed_path"), name),
+            IO.File.ReadAllText(IO.Path.Combine(AppContext.BaseDirectory, "data", "eligibility_two_patients.271")).Replace("EB*1**30**BETA SILVER HMO~", secondCoverage))
         Return name
     End Function
 
@@ -42,6 +43,22 @@ Public Class JobEligibilityResponsesTests
             f.Close()
             Assert.False(IO.File.Exists(IO.Path.Combine(Setting("edi270_processed_path"), name)))
             Assert.True(IO.File.Exists(IO.Path.Combine(Setting("edi_processed271"), name)))
+        Finally
+            Remove271(name)
+        End Try
+    End Sub
+
+    ' A coverage segment that ends after the service type lists its patient with no plan.
+    <Fact>
+    Public Sub ACoverageSegmentEndingAfterTheServiceTypeListsThePatientWithoutAPlan()
+        Dim name As String = Put271("EB*1**30~")
+        Try
+            Dim f As New SchedulerBilling.Insurance_Verification_Responses()
+            f.Show()
+            ClickFile(f, name)
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgPatientList")
+            f.Close()
+            Assert.Equal({"SMITH", ""}, {CStr(grid(2, "Last Name")), CStr(grid(2, "Status"))})
         Finally
             Remove271(name)
         End Try

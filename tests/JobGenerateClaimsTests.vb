@@ -44,7 +44,7 @@ Public Class JobGenerateClaimsTests
         Scalar("insert into fee_profiles_cpt_amt (fee_profile_id, cpt_code_id, fee_amt) values (1, @a, 65), (1, @b, 45)", "@a", pc(2), "@b", pc(3))
         Scalar("update cases set fee_profile_id = 1 where case_id = @c", "@c", pc(1))
         Dim visit As Integer = AddRow("visits", "visit_id", "patient_id, case_id, office_id, visit_date", pc(0), pc(1), 1, #3/18/2024#)
-        AddRow("phys_exam_charges", "charge_id", "visit_id, cpt_code_id, item_count", visit, pc(2), "1")
+        AddRow("phys_exam_charges", "charge_id", "visit_id, cpt_code_id", visit, pc(2))   ' no item count: one item
         AddRow("phys_exam_charges", "charge_id", "visit_id, cpt_code_id, item_count", visit, pc(3), "2")
 
         Dim f As New SchedulerBilling.GenerateClaims()

@@ -57,7 +57,14 @@ Public Class JobSubmitClaimsTests
     Public Sub EFileWritesThe837RecordsTheBatchFilesTheClaimAndUploadsIt()
         Dim claimId As Integer = NewClaim(True, 65D, 80D)
         Dim f As SchedulerBilling.SubmitPrintClaims = OpenList(claimId)
-        Dim shown As List(Of String) = Answering(Sub() Click(f, "pbElectronicFileClaims_Click"), Function(text) If(text.Contains("Do you wish to continue"), DialogResult.Yes, DialogResult.OK))
+        ' A clearinghouse login shorter than the ISA's ten characters.
+        Scalar("update clearinghouses set user_name = 'sub01', password = 'pw' where clearinghouse_id = 1")
+        Dim shown As List(Of String)
+        Try
+            shown = Answering(Sub() Click(f, "pbElectronicFileClaims_Click"), Function(text) If(text.Contains("Do you wish to continue"), DialogResult.Yes, DialogResult.OK))
+        Finally
+            Scalar("update clearinghouses set user_name = null, password = null where clearinghouse_id = 1")
+        End Try
         f.Close()
         Dim batchId As Integer = CInt(Scalar("select batch_id from submitted_claim where claim_id = @c", "@c", claimId))
         Dim name As String = CStr(Scalar("select batch_name from submitted_edi_file where batch_id = @b", "@b", batchId))
@@ -74,6 +81,7 @@ Public Class JobSubmitClaimsTests
             Dim isa As String() = seg("ISA", Nothing)
             Assert.Equal(17, isa.Length)
             Assert.Equal(105, String.Join("*", isa).Length)   ' fixed width, without the terminator
+            Assert.Equal({"03", "sub01     ", "01", "pw        "}, isa.Skip(1).Take(4).ToArray())
             Assert.Equal(control, isa(13))
             Assert.Equal({"GS", "HC", "BILLING", "CLEARINGHOUSE"}, seg("GS", Nothing).Take(4).ToArray())
             Assert.Equal(control, seg("GS", Nothing)(6))

@@ -12,16 +12,16 @@ Public Class JobViewBatchSubmissionsTests
     Public Sub ViewBatchSubmissionsListsTheBatchAndViewShowsItsClaimsAndFile()
         Dim claimId As Integer = NewClaim(True, 65D)
         Dim name As String = "test_batch_" & claimId.ToString & ".txt"
-        Answering(Sub() Call New SchedulerBilling.Edi5010Generator().Generate_Claim(New ArrayList From {claimId}, New ArrayList, name), Function(text) DialogResult.OK)
-        Dim batchId As Integer = CInt(Scalar("select batch_id from submitted_claim where claim_id = @c", "@c", claimId))
-        Threading.Thread.Sleep(1100)   ' the To date keeps the time of day to the second
-
         Dim f As New SchedulerBilling.ViewBatchSubmissions()
         Dim opened As New List(Of Form)
         Dim claims As DataGridView = Nothing
         Dim fileText As String = Nothing
         Try
+            ' The screen is open before the batch is made; Search still finds it, made later on the To date.
             f.Show()
+            Answering(Sub() Call New SchedulerBilling.Edi5010Generator().Generate_Claim(New ArrayList From {claimId}, New ArrayList, name), Function(text) DialogResult.OK)
+            Dim batchId As Integer = CInt(Scalar("select batch_id from submitted_claim where claim_id = @c", "@c", claimId))
+            Click(f, "pbSearchClaims_Click")
             Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgClaimsList")
             Dim row As Integer = Enumerable.Range(1, grid.Rows.Count - 1).Single(Function(r) CInt(grid(r, "Batch ID")) = batchId)
             Assert.Equal(name, grid(row, "File Name"))
