@@ -116,7 +116,6 @@ Public Class BillingResponses
         Dim claimCount As Integer = 0
         Dim deniedCount As Integer = 0
         Dim payer As String
-        Dim chargedInt As Integer
         Dim totalPaid As Decimal = 0
 
         For Each row In fgElectronicResponses.Rows
@@ -140,7 +139,6 @@ Public Class BillingResponses
 
                     checkAmount = 0
                     chargedAmt = 0
-                    chargedInt = 0
                     totalPaid = 0
                     claimCount = 0
                     deniedCount = 0

@@ -345,9 +345,9 @@ Partial Public Class PayClaims
 
         oChildRow.Item("TotalAmount") = dec_TotalAmount
         ' The balance subtracts header and detail insurance payments, both write-off kinds and the
-        ' payment's header and detail patient payments. For example, total 200, insurance 120, adjustment
-        ' write-off 30, patient 20 and write-off 10 leave 20. The patient figure belongs to this
-        ' payment row only.
+        ' payment's header and detail patient payments. For example, total 200, insurance 120,
+        ' adjustment write-off 30, patient 20 and write-off 10 leave 20. The patient figure belongs
+        ' to this payment row only.
         oChildRow.Item("CurrentBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
         oChildRow.Item("NewBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
 
