@@ -1,4 +1,4 @@
-' Accounts receivable (job 10) through the screen as the menu opens it: aging by insurer and
+' Accounts receivable through the screen as the menu opens it: aging by insurer and
 ' range with its boundaries, the detail tab a double-click opens, Open Patient (fee history),
 ' Print; and the Cash detail agreeing with the main grid.
 Imports C1.Win.C1FlexGrid

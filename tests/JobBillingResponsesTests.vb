@@ -1,4 +1,4 @@
-' Job 9, billing responses (835): BillingResponses lists an 835 written for a claim made here,
+' Billing responses (835): BillingResponses lists an 835 written for a claim made here,
 ' Process opens BillingResponseViewer, the payer is linked, Apply posts the payment once and records
 ' the file, check and claim; Archive moves the file, PDF writes the report.
 Imports C1.Win.C1FlexGrid

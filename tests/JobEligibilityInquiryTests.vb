@@ -1,4 +1,4 @@
-' Job 12, eligibility inquiry (270): UnverifiedPatients lists the cases to verify, Verify writes
+' Eligibility inquiry (270): UnverifiedPatients lists the cases to verify, Verify writes
 ' the 270 of the selected ones into edi270_path, records edi270_file and marks those cases.
 Imports Xunit
 

@@ -1,4 +1,4 @@
-' Job 13, eligibility responses (271): Insurance_Verification_Responses lists the 271 files,
+' Eligibility responses (271): Insurance_Verification_Responses lists the 271 files,
 ' shows the patients, payers and coverage parsed from the one clicked, and Apply archives it.
 Imports Xunit
 

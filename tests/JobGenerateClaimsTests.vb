@@ -1,4 +1,4 @@
-' Job 1, generate claims: GenerateClaims as the menu opens it lists a patient's unbilled fee
+' Generate claims: GenerateClaims as the menu opens it lists a patient's unbilled fee
 ' history and Generate turns the ticked lines into one claim; Create Fee History writes a visit's
 ' charges as fee history on the patient and makes no claim.
 Imports Xunit

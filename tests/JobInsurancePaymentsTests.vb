@@ -1,4 +1,4 @@
-' Insurance payments (job 6) through InsurancePayment() as the menu opens it: the checks listed
+' Insurance payments through InsurancePayment() as the menu opens it: the checks listed
 ' with filters, New/Edit (InsurancePaymentEdit) saving insurance_payments, Show Claims
 ' (InsurancePaymentDistrib), and Remove deleting an unallocated check but refusing an allocated one.
 Imports C1.Win.C1FlexGrid

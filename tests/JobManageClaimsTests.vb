@@ -1,4 +1,4 @@
-' Job 2, manage claims: ManageClaims as the menu opens it lists a patient's claims with counts,
+' Manage claims: ManageClaims as the menu opens it lists a patient's claims with counts,
 ' Verify Claims records a missing diagnosis and shows it in the Errors pane, Transactions shows a
 ' posting and Reverse restores the balance (refusing part of one day's postings, doing nothing
 ' with nothing ticked), Remove Claim refuses a filed claim and removes a pending one, Edit Claim

@@ -1,4 +1,4 @@
-' Patient lists error checking (job 14) through the screen as the menu opens it: each of the four
+' Patient lists error checking through the screen as the menu opens it: each of the four
 ' list types returns the rows it should, the status and cash filters, the refusal of today's
 ' date, and Print.
 Imports C1.Win.C1FlexGrid

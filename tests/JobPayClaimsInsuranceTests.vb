@@ -1,4 +1,4 @@
-' Pay claims, insurance (job 7) through PayClaims("Insurance", 0) as the menu opens it: the payer's
+' Pay claims, insurance through PayClaims("Insurance", 0) as the menu opens it: the payer's
 ' checks, a claim's lines with allowed amounts, Clear Line / Clear Grid, row totals, 80 %, Apply
 ' Payment From Patient, the adjustment codes dialog, Save against the check, Reverse and Erase.
 Imports C1.Win.C1FlexGrid

@@ -1,4 +1,4 @@
-' Pay claims, patient (job 8) through PayClaims("Patient", id) as the menu opens it after the
+' Pay claims, patient through PayClaims("Patient", id) as the menu opens it after the
 ' patient search: Disburse spreads a check over the ticked claims, the rest as the remainder option says.
 Imports C1.Win.C1FlexGrid
 Imports Melralin.Solutions.swWindowControls

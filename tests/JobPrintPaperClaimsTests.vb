@@ -1,4 +1,4 @@
-' Job 4, print paper claims: SubmitPrintClaims' Print Paper Claims fills and flattens a CMS-1500 page
+' Print paper claims: SubmitPrintClaims' Print Paper Claims fills and flattens a CMS-1500 page
 ' per claim into the preview; Print offers CMS1500Options, whose Save To Disk and Save To Disk As PDF
 ' write into gCMS1500ExportPath.
 Imports iTextSharp.text.pdf

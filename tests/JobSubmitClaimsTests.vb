@@ -1,4 +1,4 @@
-' Job 3, submit claims electronically: SubmitPrintClaims' E-File writes the 837 into export_path,
+' Submit claims electronically: SubmitPrintClaims' E-File writes the 837 into export_path,
 ' records the batch, files the claims and uploads the file to the clearinghouse's FTP server.
 Imports Xunit
 

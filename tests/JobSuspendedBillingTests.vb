@@ -1,4 +1,4 @@
-' Job 11, suspended billing: SuspendedBilling lists the suspended cases ticked; unticking one and
+' Suspended billing: SuspendedBilling lists the suspended cases ticked; unticking one and
 ' saving (answering Yes) lifts its suspension only; answering No changes nothing.
 Imports Xunit
 

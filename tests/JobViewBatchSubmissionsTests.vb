@@ -1,4 +1,4 @@
-' Job 5, view batch submissions: ViewBatchSubmissions lists the e-filed batches by date; View opens
+' View batch submissions: ViewBatchSubmissions lists the e-filed batches by date; View opens
 ' RegenerateSubmissions with the batch's claims and the text of its file.
 Imports Xunit
 
