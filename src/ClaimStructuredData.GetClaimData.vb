@@ -73,8 +73,8 @@ Partial Public Class ClaimStructuredData
                 aFormFields = New Dictionary(Of String, FormFieldProps)
                 aFormFields.Clear()
                 _aPaymentIds.Clear()
-                Dim xyz As New FormFieldProps
-                Dim xyzAlt As New AltValues
+                Dim formField As New FormFieldProps
+                Dim alternateValues As New AltValues
 
                 'first load the form fields on the claim
                 SQL = "SELECT form_field_id, field_name, start_row_pos, max_rows, start_col_pos, max_cols, page" & _
@@ -83,23 +83,23 @@ Partial Public Class ClaimStructuredData
                 dr = dbHelper.ExecuteReader(TmpConnection1, CommandType.Text, SQL)
 
                 Do While dr.Read
-                    xyz = New FormFieldProps
-                    xyz.FieldId = intNullToEmpty(dr("form_field_id"))
-                    xyz.Name = sNullToEmpty(dr("field_name"))
-                    xyz.StartRowPos = intNullToEmpty(dr("start_row_pos"))
-                    xyz.MaxRows = intNullToEmpty(dr("max_rows"))
-                    xyz.StartColPos = intNullToEmpty(dr("start_col_pos"))
-                    xyz.MaxCols = intNullToEmpty(dr("max_cols"))
-                    xyz.Page = intNullToEmpty(dr("page"))
-                    aFormFields.Add(xyz.Name, xyz)
+                    formField = New FormFieldProps
+                    formField.FieldId = intNullToEmpty(dr("form_field_id"))
+                    formField.Name = sNullToEmpty(dr("field_name"))
+                    formField.StartRowPos = intNullToEmpty(dr("start_row_pos"))
+                    formField.MaxRows = intNullToEmpty(dr("max_rows"))
+                    formField.StartColPos = intNullToEmpty(dr("start_col_pos"))
+                    formField.MaxCols = intNullToEmpty(dr("max_cols"))
+                    formField.Page = intNullToEmpty(dr("page"))
+                    aFormFields.Add(formField.Name, formField)
                 Loop
                 dr.Close()
                 'add one for the alternate values - always first
-                xyz = New FormFieldProps
+                formField = New FormFieldProps
                 ' The "alt_values" entry holds the AltValues object that is filled in below. Field
                 ' names from grid_form_fields must be unique and must not be "alt_values", because
                 ' Dictionary.Add throws on a repeated key.
-                aFormFields.Add("alt_values", xyz)
+                aFormFields.Add("alt_values", formField)
 
                 SQL = "SELECT a.payment_id, b.patient_claim_no, b.insurance_level, b.create_dt, b.insurance_id, b.resubmission_code, b.resubmission_claim_no "
                 SQL &= " FROM patient_claims_payments a, patient_claims b, patient_payment c "
@@ -403,7 +403,7 @@ Partial Public Class ClaimStructuredData
                     End Select
                     SetFormField("payer_type_code", insured_payer_type, False)
                     SetFormField("insur_policy_no", sNullToEmpty(dr("insur_policy_no" & sinsurance_id)), False)
-                    xyzAlt.InsuredPolicyNumber = sNullToEmpty(dr("insur_policy_no" & sinsurance_id))
+                    alternateValues.InsuredPolicyNumber = sNullToEmpty(dr("insur_policy_no" & sinsurance_id))
 
 
                     ' An insured id of 0 means no insured record, and the claim is then filled as
@@ -456,30 +456,30 @@ Partial Public Class ClaimStructuredData
                         SetFormField("insured_first_name", patient_first_name1, False)
                         SetFormField("insured_last_name", patient_last_name1, False)
                         SetFormField("insured_middle_name", patient_middle_name1, False)
-                        xyzAlt.InsuredName = patient_last_name1 & ", " & patient_first_name1 & IIf(patient_middle_name1 <> "", ", " & patient_middle_name1, "")
-                        xyzAlt.InsuredAddress1 = patient_address11
-                        xyzAlt.InsuredAddress2 = patient_address21
-                        xyzAlt.InsuredCity = patient_city1
-                        xyzAlt.InsuredState = patient_state1
-                        xyzAlt.InsuredZipCode = patient_zip1
-                        xyzAlt.InsuredPhone = patient_phone1
+                        alternateValues.InsuredName = patient_last_name1 & ", " & patient_first_name1 & IIf(patient_middle_name1 <> "", ", " & patient_middle_name1, "")
+                        alternateValues.InsuredAddress1 = patient_address11
+                        alternateValues.InsuredAddress2 = patient_address21
+                        alternateValues.InsuredCity = patient_city1
+                        alternateValues.InsuredState = patient_state1
+                        alternateValues.InsuredZipCode = patient_zip1
+                        alternateValues.InsuredPhone = patient_phone1
 
                         If patient_dt_birth.ToString("yyyy") <> "0001" Then
                             SetFormField("insured_birth_mm", patient_dt_birth.ToString("MM"), False)
                             SetFormField("insured_birth_dd", patient_dt_birth.ToString("dd"), False)
                             SetFormField("insured_birth_yy", patient_dt_birth.ToString("yyyy"), False)
 
-                            xyzAlt.InsuredBirthMonth = patient_dt_birth.ToString("MM")
-                            xyzAlt.InsuredBirthDay = patient_dt_birth.ToString("dd")
-                            xyzAlt.InsuredBirthYear = patient_dt_birth.ToString("yyyy")
+                            alternateValues.InsuredBirthMonth = patient_dt_birth.ToString("MM")
+                            alternateValues.InsuredBirthDay = patient_dt_birth.ToString("dd")
+                            alternateValues.InsuredBirthYear = patient_dt_birth.ToString("yyyy")
                         End If
 
                         If patient_sex1 = "Female" Then
                             SetFormField("insured_sex_female", "X", False)
-                            xyzAlt.InsuredSexFemale = "X"
+                            alternateValues.InsuredSexFemale = "X"
                         Else
                             SetFormField("insured_sex_male", "X", False)
-                            xyzAlt.InsuredSexMale = "X"
+                            alternateValues.InsuredSexMale = "X"
                         End If
                     Else
                         Dim insured_address11 As String = ""
@@ -563,13 +563,13 @@ Partial Public Class ClaimStructuredData
                             SetFormField("insured_first_name", sNullToEmpty(dr2("first_name")), False)
                             SetFormField("insured_last_name", sNullToEmpty(dr2("last_name")), False)
                             SetFormField("insured_middle_name", GetInitial(sNullToEmpty(dr2("middle_initial"))), False)
-                            xyzAlt.InsuredName = sNullToEmpty(dr2("last_name")) & ", " & sNullToEmpty(dr2("first_name")) & IIf(sNullToEmpty(dr2("middle_initial")) <> "", ", " & GetInitial(sNullToEmpty(dr2("middle_initial"))), "")
-                            xyzAlt.InsuredAddress1 = insured_address11
-                            xyzAlt.InsuredAddress2 = insured_address21
-                            xyzAlt.InsuredCity = sNullToEmpty(dr2("city"))
-                            xyzAlt.InsuredState = sNullToEmpty(dr2("state"))
-                            xyzAlt.InsuredZipCode = sNullToEmpty(dr2("zip"))
-                            xyzAlt.InsuredPhone = insured_phone1
+                            alternateValues.InsuredName = sNullToEmpty(dr2("last_name")) & ", " & sNullToEmpty(dr2("first_name")) & IIf(sNullToEmpty(dr2("middle_initial")) <> "", ", " & GetInitial(sNullToEmpty(dr2("middle_initial"))), "")
+                            alternateValues.InsuredAddress1 = insured_address11
+                            alternateValues.InsuredAddress2 = insured_address21
+                            alternateValues.InsuredCity = sNullToEmpty(dr2("city"))
+                            alternateValues.InsuredState = sNullToEmpty(dr2("state"))
+                            alternateValues.InsuredZipCode = sNullToEmpty(dr2("zip"))
+                            alternateValues.InsuredPhone = insured_phone1
 
                             Dim insured_date_birth As Date = dtNullToEmpty(dr2("date_of_birth"))
                             If insured_date_birth.ToString("yyyy") <> "0001" Then
@@ -577,16 +577,16 @@ Partial Public Class ClaimStructuredData
                                 SetFormField("insured_birth_dd", dtNullToEmpty(dr2("date_of_birth")).ToString("dd"), False)
                                 SetFormField("insured_birth_yy", dtNullToEmpty(dr2("date_of_birth")).ToString("yyyy"), False)
 
-                                xyzAlt.InsuredBirthMonth = dtNullToEmpty(dr2("date_of_birth")).ToString("MM")
-                                xyzAlt.InsuredBirthDay = dtNullToEmpty(dr2("date_of_birth")).ToString("dd")
-                                xyzAlt.InsuredBirthYear = dtNullToEmpty(dr2("date_of_birth")).ToString("yyyy")
+                                alternateValues.InsuredBirthMonth = dtNullToEmpty(dr2("date_of_birth")).ToString("MM")
+                                alternateValues.InsuredBirthDay = dtNullToEmpty(dr2("date_of_birth")).ToString("dd")
+                                alternateValues.InsuredBirthYear = dtNullToEmpty(dr2("date_of_birth")).ToString("yyyy")
                             End If
                             If sNullToEmpty(dr2("sex")) = "Female" Then
                                 SetFormField("insured_sex_female", "X", False)
-                                xyzAlt.InsuredSexFemale = "X"
+                                alternateValues.InsuredSexFemale = "X"
                             Else
                                 SetFormField("insured_sex_male", "X", False)
-                                xyzAlt.InsuredSexMale = "X"
+                                alternateValues.InsuredSexMale = "X"
                             End If
 
                         Loop
@@ -639,8 +639,8 @@ Partial Public Class ClaimStructuredData
                             SetFormField("other_ins_middle_int", IIf(sNullToEmpty(dr2("middle_initial")) <> "", ", " & GetInitial(sNullToEmpty(dr2("middle_initial"))), ""), False)
                             SetFormField("other_ins_grp_policy", sNullToEmpty(dr2("policy_no")), False)
                             '*** ALT VALUE ***
-                            xyzAlt.OtherInsuredName = sNullToEmpty(dr2("last_name")) & ", " & sNullToEmpty(dr2("first_name")) & IIf(sNullToEmpty(dr2("middle_initial")) <> "", ", " & GetInitial(sNullToEmpty(dr2("middle_initial"))), "")
-                            xyzAlt.OtherInsuredPolicyNumber = sNullToEmpty(dr2("policy_no"))
+                            alternateValues.OtherInsuredName = sNullToEmpty(dr2("last_name")) & ", " & sNullToEmpty(dr2("first_name")) & IIf(sNullToEmpty(dr2("middle_initial")) <> "", ", " & GetInitial(sNullToEmpty(dr2("middle_initial"))), "")
+                            alternateValues.OtherInsuredPolicyNumber = sNullToEmpty(dr2("policy_no"))
 
                         Loop
                         dr2.Close()
@@ -648,7 +648,7 @@ Partial Public Class ClaimStructuredData
                         SQL2 = "Select name from insurance where insurance_id = " & intNullToEmpty(dr("insurance_id" & slevel)).ToString
                         dr2 = dbHelper.ExecuteReader(TmpConnection2, CommandType.Text, SQL2)
                         Do While dr2.Read
-                            xyzAlt.OtherInsurancePlanName = sNullToEmpty(dr2("name"))
+                            alternateValues.OtherInsurancePlanName = sNullToEmpty(dr2("name"))
 
                         Loop
                         dr2.Close()
@@ -695,7 +695,7 @@ Partial Public Class ClaimStructuredData
                     insurance_city_st = sNullToEmpty(dr("city")) & ", " & sNullToEmpty(dr("state")) & " " & sNullToEmpty(dr("zip"))
 
                     If box11_b_claim_no = "Y" Then SetFormField("insured_claim_no", sNullToEmpty(dr("insur_claim_no" & sinsurance_id)), False)
-                    xyzAlt.InsurancePlanName = insurance_name
+                    alternateValues.InsurancePlanName = insurance_name
                     ' For Medicare the group number and other-plan name come from fixed levels.
                     ' Other payers use the plan group name and number of this claim's level.
                     If bIsMedicare Then
@@ -731,13 +731,13 @@ Partial Public Class ClaimStructuredData
                         If bIsSecondaryIns Or bIsTertiaryIns Then SetFormField("other_ins_plan_name", sNullToEmpty(dr("insur_group_name" & slevel)), False)
                         SetFormField("insured_group_no", sNullToEmpty(dr("insur_group_no" & sinsurance_id)), False)
                     End If
-                    xyzAlt.InsuredGroupNumber = sNullToEmpty(dr("insur_group_no" & sinsurance_id))
+                    alternateValues.InsuredGroupNumber = sNullToEmpty(dr("insur_group_no" & sinsurance_id))
                     If slevel <> "" Then
                         SetFormField("other_health_plan_y", "X", False)
-                        xyzAlt.SecondInsurancePlanYes = "X"
+                        alternateValues.SecondInsurancePlanYes = "X"
                     Else
                         SetFormField("other_health_plan_n", "X", False)
-                        xyzAlt.SecondInsurancePlanNo = "X"
+                        alternateValues.SecondInsurancePlanNo = "X"
                     End If
 
                     'box 19
@@ -1179,12 +1179,12 @@ Partial Public Class ClaimStructuredData
                                 SetFormField("charge_description" & iCounter.ToString, sChargeDescription, False)
                                 ' The changed props are stored back under the same key so the
                                 ' dictionary holds the drug details.
-                                If aFormFields.TryGetValue("charge_description" & iCounter.ToString, xyz) Then
-                                    xyz.DrugCode = sNullToEmpty(dr("drug_code"))
-                                    xyz.DrugQuantity = sNullToEmpty(dr("drug_quantity"))
-                                    xyz.DrugMeasurement = sNullToEmpty(dr("drug_measurement"))
-                                    xyz.DrugBillingUnits = sNullToEmpty(dr("billing_units"))
-                                    aFormFields("charge_description" & iCounter.ToString) = xyz
+                                If aFormFields.TryGetValue("charge_description" & iCounter.ToString, formField) Then
+                                    formField.DrugCode = sNullToEmpty(dr("drug_code"))
+                                    formField.DrugQuantity = sNullToEmpty(dr("drug_quantity"))
+                                    formField.DrugMeasurement = sNullToEmpty(dr("drug_measurement"))
+                                    formField.DrugBillingUnits = sNullToEmpty(dr("billing_units"))
+                                    aFormFields("charge_description" & iCounter.ToString) = formField
                                 End If
                             End If
                             SetFormField("charge" & iCounter.ToString & "_mod1", smod1, False)
@@ -1213,10 +1213,10 @@ Partial Public Class ClaimStructuredData
                             SetFormField("charge_cpt" & iCounter.ToString, scpt, False)
                             ' The CPT field keeps the payment and detail ids so each printed line
                             ' can be traced back to its payment detail row.
-                            If aFormFields.TryGetValue("charge_cpt" & iCounter.ToString, xyz) Then
-                                xyz.PaymentId = iPaymentId
-                                xyz.PaymentDetailId = intNullToEmpty(dr("detail_id"))
-                                aFormFields("charge_cpt" & iCounter.ToString) = xyz
+                            If aFormFields.TryGetValue("charge_cpt" & iCounter.ToString, formField) Then
+                                formField.PaymentId = iPaymentId
+                                formField.PaymentDetailId = intNullToEmpty(dr("detail_id"))
+                                aFormFields("charge_cpt" & iCounter.ToString) = formField
                             End If
 
                             'Diagnostic Pointer
@@ -2235,10 +2235,10 @@ Partial Public Class ClaimStructuredData
                 Loop
                 dr.Close()
 
-                xyz = New FormFieldProps
-                If aFormFields.TryGetValue("alt_values", xyz) Then
-                    xyz.AltValues = xyzAlt
-                    aFormFields.Item("alt_values") = xyz
+                formField = New FormFieldProps
+                If aFormFields.TryGetValue("alt_values", formField) Then
+                    formField.AltValues = alternateValues
+                    aFormFields.Item("alt_values") = formField
                 End If
                 ' The alternate values are attached just before the claim's fields are added to
                 ' the result.
