@@ -32,7 +32,7 @@ Partial Public Class PayClaims
     Dim sSQL As String
     Dim tpd As SchedulerGlobals.globals.StructPaymentDetails
     Dim sPayType As String
-    Dim dctr As Decimal
+    Dim dec_PayerWriteOff As Decimal
     Dim clr() As String
     Dim p_color As Drawing.Color
     Dim dtDate As DateTime
@@ -341,15 +341,15 @@ Partial Public Class PayClaims
         dec_WriteOff = decNullToZero(objDataRd("adjust_writeoff")) + decNullToZero(objDataRd("det_adjust_writeoff"))
         dec_PatientPmts = decNullToZero(objDataRd("pat_payments")) + decNullToZero(objDataRd("det_pat_payments"))
         dec_CurrentBalance = decNullToZero(objDataRd("pat_balance"))
-        dctr = decNullToZero(objDataRd("writeoff")) + decNullToZero(objDataRd("det_writeoff"))
+        dec_PayerWriteOff = decNullToZero(objDataRd("writeoff")) + decNullToZero(objDataRd("det_writeoff"))
 
         oChildRow.Item("TotalAmount") = dec_TotalAmount
         ' The balance subtracts header and detail insurance payments, both write-off kinds and the
         ' payment's header and detail patient payments. For example, total 200, insurance 120,
         ' adjustment write-off 30, patient 20 and write-off 10 leave 20. The patient figure belongs
         ' to this payment row only.
-        oChildRow.Item("CurrentBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
-        oChildRow.Item("NewBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
+        oChildRow.Item("CurrentBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dec_PayerWriteOff
+        oChildRow.Item("NewBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dec_PayerWriteOff
 
         oChildRow.Item("NextInsurance") = sInsName
 
@@ -411,7 +411,7 @@ Partial Public Class PayClaims
         dec_WriteOff = decNullToZero(objDataRd("adjust_writeoff"))
         dec_PatientPmts = decNullToZero(objDataRd("pat_payments"))
         dec_CurrentBalance = decNullToZero(objDataRd("pat_balance"))
-        dctr = decNullToZero(objDataRd("writeoff"))
+        dec_PayerWriteOff = decNullToZero(objDataRd("writeoff"))
 
         ' The payer payment starts at 0; only a split row with paid_amt of zero or more replaces
         ' it.
@@ -422,8 +422,8 @@ Partial Public Class PayClaims
         '''''''''''''''''''''''''control the display of payments details in RESPONSIBLE PARTY column'''''''''''''''''''''''''''''''''''
         If dec_InsPayments > 0 Or dec_WriteOff > 0 Then
 
-          oChildRow.Item("CurrentBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
-          oChildRow.Item("NewBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dctr
+          oChildRow.Item("CurrentBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dec_PayerWriteOff
+          oChildRow.Item("NewBalance") = dec_TotalAmount - dec_InsPayments - dec_WriteOff - dec_PatientPmts - dec_PayerWriteOff
 
           ' When this global is set, Allowed defaults to the current balance; later split or
           ' allowed-amount lookups can still replace it.
