@@ -134,7 +134,7 @@ Public Class Edi270Generator
         GS05 = timenSeconds
         GS06 = "0" + interchange_control_number
         GS07 = "X"
-        GS08 = "00410"
+        GS08 = "004010X092A1"
         ' ST
         ST01 = "270"
         ST02 = interchange_control_number
@@ -156,7 +156,8 @@ Public Class Edi270Generator
         GE01 = ""
         GE02 = ""
         ' IEA
-        IEA01 = ""
+        ' One functional group.
+        IEA01 = "1"
         IEA02 = ""
     End Sub
 
@@ -188,7 +189,7 @@ Public Class Edi270Generator
             While CharacterCount(ST02) <= 3
                 ST02 = "0" + ST02
             End While
-            GE02 = ST02
+            GE02 = GS06
             IEA02 = ISA13
             ' Each Generate call increments segment_count, and GenerateSE reads it. SE must
             ' therefore be built after every segment before it. edi_string and segment_count are
@@ -315,7 +316,7 @@ Public Class Edi270Generator
         Return nm
     End Function
     Private Function Generate2100B_NM1(ByVal information_receiver_identification_number As String) As String
-        Dim nm As String = "NM1*PR*2******PI*" + information_receiver_identification_number + "~"
+        Dim nm As String = "NM1*1P*2******XX*" + information_receiver_identification_number + "~"
         segment_count+=1
         Return nm
     End Function
@@ -330,8 +331,8 @@ Public Class Edi270Generator
         Return DMG
     End Function
     Private Function GenerateSE() As String
-        ' Counts every segment built before SE, starting with ISA.
-        SE01 = segment_count
+        ' Counts ST through SE: every segment built before SE except ISA and GS, plus SE itself.
+        SE01 = segment_count - 1
         SE02 = ST02
 
         Dim SE As String = ""
@@ -339,8 +340,8 @@ Public Class Edi270Generator
         Return SE
     End Function
     Private Function GenerateGE() As String
-        ' This is the number of patient rows written.
-        GE01 = transactionCount
+        ' The group holds one transaction set.
+        GE01 = "1"
 
         Dim GE As String = ""
         GE = "GE*" + GE01 + "*" + GE02 + "~"

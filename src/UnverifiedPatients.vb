@@ -74,9 +74,9 @@ Public Class UnverifiedPatients
 
         If cmbView.Text = cmbValue1 Then
             ' The "u" format begins with "yyyy-MM-dd", so the first 10 characters are the date
-            ' alone. BETWEEN includes both ends.
+            ' alone. BETWEEN includes both ends, and the end runs to 23:59 of the To day.
             query = query + " AND c.start_dt BETWEEN '" & dtpFromDate.Value.ToString("u").Substring(0, 10) _
-                         & "' AND '" & dtpToDate.Value.ToString("u").Substring(0, 10) & "'"
+                         & "' AND '" & dtpToDate.Value.ToString("u").Substring(0, 10) & " 23:59'"
             datecheckFlag = True
         ElseIf cmbView.Text = cmbValue2 Then
             query = query + " AND ins1_verification_status = 'Failed' "

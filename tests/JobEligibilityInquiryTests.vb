@@ -1,5 +1,6 @@
-' Eligibility inquiry (270): UnverifiedPatients lists the cases to verify, Verify writes
-' the 270 of the selected ones into edi270_path, records edi270_file and marks those cases.
+' Eligibility inquiry (270): UnverifiedPatients lists the cases to verify (Scheduled Patients:
+' those with an appointment in the dates), Verify writes the 270 of the selected ones into
+' edi270_path, records edi270_file and marks those cases.
 Imports Xunit
 
 Public Class JobEligibilityInquiryTests
@@ -52,6 +53,39 @@ Public Class JobEligibilityInquiryTests
             Assert.Contains("~NM1*PR*2******PI*VP777~", edi)
             Assert.Contains("~NM1*IL*1*Chosen*Ann****MI*POL270A~", edi)
             Assert.DoesNotContain("Other", edi)
+        Finally
+            IO.File.Delete(IO.Path.Combine(path, name))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScheduledPatientsListsTodaysAppointmentsAndTheirInquiryIsOneTransactionSetInOneGroup()
+        Dim first As Integer() = NewCase("First", "POL270D")
+        Dim second As Integer() = NewCase("Second", "POL270E")
+        Dim path As String = Setting("edi270_path")
+        Dim f As New SchedulerBilling.UnverifiedPatients(1)
+        f.Show()
+        Member(Of DateTimePicker)(f, "dtpFromDate").Value = Date.Today
+        Member(Of DateTimePicker)(f, "dtpToDate").Value = Date.Today
+        Click(f, "btSearch_Click")
+        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Member(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "fgPatientList")
+        Dim rows As List(Of Integer) = Enumerable.Range(1, grid.Rows.Count - 1).Where(Function(r) {first(1), second(1)}.Contains(CInt(grid(r, "case_id")))).ToList()
+        Assert.Equal(2, rows.Count)
+        rows.ForEach(Sub(r) grid(r, "Select") = True)
+        Dim before As Integer = CInt(Scalar("select coalesce(max(file_id), 0) from edi270_file"))
+        Answering(Sub() Click(f, "btnVerify_Click"), Function(text) DialogResult.OK)
+        f.Close()
+        Dim name As String = CStr(Scalar("select file_name from edi270_file where file_id = @f", "@f", before + 1))
+        Try
+            Dim segments As String() = IO.File.ReadAllText(IO.Path.Combine(path, name)).TrimEnd("~"c).Split("~"c)
+            Dim gs As String() = segments(1).Split("*"c)
+            Assert.Equal("004010X092A1", gs(8))
+            Assert.Contains("NM1*1P*2******XX*1245319599", segments)
+            Dim st As Integer = Array.FindIndex(segments, Function(x) x.StartsWith("ST*"))
+            Dim se As Integer = Array.FindIndex(segments, Function(x) x.StartsWith("SE*"))
+            Assert.Equal((se - st + 1).ToString(), segments(se).Split("*"c)(1))
+            Assert.Equal("GE*1*" & gs(6), segments(se + 1))
+            Assert.Equal("IEA*1*" & segments(0).Split("*"c)(13), segments(se + 2))
         Finally
             IO.File.Delete(IO.Path.Combine(path, name))
         End Try
