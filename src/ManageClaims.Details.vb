@@ -147,6 +147,7 @@ Partial Public Class ManageClaims
         PopulateSubmissions(fgClaimsList(fgClaimsList.Row, 0), Nothing, Nothing)
     End Sub
     Private Sub pbEditClaim_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbEditClaim.Click
+        If fgClaimsList.Row <= 0 Then Exit Sub
         Dim frm As New ClaimEditvb(fgClaimsList(fgClaimsList.Row, "ClaimId"), fgClaimsList(fgClaimsList.Row, "ClaimNo"), fgClaimsList(fgClaimsList.Row, "PatientId"))
         frm.StartPosition = FormStartPosition.CenterScreen
         frm.TopMost = True

@@ -2,7 +2,8 @@
 ' Verify Claims records a missing diagnosis and shows it in the Errors pane, Transactions shows a
 ' posting and Reverse restores the balance (refusing part of one day's postings, doing nothing
 ' with nothing ticked), Remove Claim refuses a filed claim and removes a pending one, Edit Claim
-' saves, Get Patient Info and the Timely Report (EOB) show the claim's patient and postings.
+' opens nothing with no claim row and saves, Get Patient Info and the Timely Report (EOB) show
+' the claim's patient and postings.
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
@@ -167,6 +168,13 @@ Public Class JobManageClaimsTests
         Dim detail As Integer = DetailIds(claimId)(0)
         Post(claimId, NewCheck(claimId), detail, #3/20/2024#, 50D, 10D, 5D)
         Dim f As SchedulerBilling.ManageClaims = OpenForPatient(claimId)
+
+        ' With no claim row current, Edit Claim opens nothing.
+        Dim g As C1FlexGrid = Grid(f, "fgClaimsList")
+        Dim current As Integer = g.Row
+        g.Row = -1
+        Assert.Empty(DialogsOpenedBy(Sub() Click(f, "pbEditClaim_Click")))
+        g.Row = current
 
         Answering(Sub() Click(f, "pbEditClaim_Click"), Function(text) DialogResult.OK,
             Sub(d)
