@@ -196,11 +196,11 @@ Partial Public Class PayClaims
                    ' stays in NewBalance.
                    fgServiceDates(fgRow, "ResponsibleParty") = "Writeoff"
                ElseIf gRemaindersLessThanAction = "Patient" Then
-                   ' Routing to the patient moves the remainder into coinsurance. For example,
+                   ' Routing to the patient adds the remainder to coinsurance. For example,
                    ' balance 150, paid 90, write-off 30 gives a remainder of 30 and a NewBalance
                    ' of 0.
-                   fgServiceDates(fgRow, "PatientCoInsurance") = Remainder
-                   CoInsurance = Remainder
+                   fgServiceDates(fgRow, "PatientCoInsurance") = CoInsurance + Remainder
+                   CoInsurance += Remainder
                End If
            End If
            ' This check runs independently of the one above. If the two thresholds overlap, both
@@ -209,14 +209,14 @@ Partial Public Class PayClaims
                If gRemaindersGreaterThanAction = "Writeoff" Then
                    fgServiceDates(fgRow, "ResponsibleParty") = "Writeoff"
                ElseIf gRemaindersGreaterThanAction = "Patient" Then
-                   fgServiceDates(fgRow, "PatientCoInsurance") = Remainder
-                   CoInsurance = Remainder
+                   fgServiceDates(fgRow, "PatientCoInsurance") = CoInsurance + Remainder
+                   CoInsurance += Remainder
                ElseIf gRemaindersGreaterThanAction = "Next Insurance(if available)/Othewise Patient" Then
                    If fgServiceDates(fgRow, "NextInsurance") <> "" Then
                        fgServiceDates(fgRow, "ResponsibleParty") = fgServiceDates(fgRow, "NextInsurance")
                    Else
-                       fgServiceDates(fgRow, "PatientCoInsurance") = Remainder
-                       CoInsurance = Remainder
+                       fgServiceDates(fgRow, "PatientCoInsurance") = CoInsurance + Remainder
+                       CoInsurance += Remainder
                    End If
                ElseIf gRemaindersGreaterThanAction = "Next Insurance(if available)/Othewise Writeoff" Then
                    If fgServiceDates(fgRow, "NextInsurance") <> "" Then

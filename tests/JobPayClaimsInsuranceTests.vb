@@ -1,6 +1,7 @@
 ' Pay claims, insurance through PayClaims("Insurance", 0) as the menu opens it: the payer's
 ' checks, a claim's lines with allowed amounts, Clear Line / Clear Grid, row totals, 80 %, Apply
-' Payment From Patient, the adjustment codes dialog, Save against the check, Reverse and Erase.
+' Payment From Patient, the adjustment codes dialog, Save against the check, Reverse and Erase; a
+' remainder with no next insurance added to the patient's coinsurance.
 Imports C1.Win.C1FlexGrid
 Imports Melralin.Solutions.swWindowControls
 Imports Xunit
@@ -123,6 +124,28 @@ Public Class JobPayClaimsInsuranceTests
             Assert.Equal(220D, s.Num("select ins_balance from patient_claims where claim_id = @c"))
             Assert.Equal(0D, s.Num("select count(*) from patient_payment_detail where allocated_to_claim = @c"))
             Assert.Equal(0D, s.Num("select count(*) from patient_claims where claim_id = @c and paid_dt is not null"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub APaymentWithNoNextInsuranceAddsTheRemainderToTheCoInsuranceAlreadyThere()
+        Dim s As PaymentScenario = PaymentScenario.Make(500D)
+        s.ClaimId = s.MakeClaim(s.NewCharges(s.NewCase(s.Ins1), {100D}))
+        Dim f As New SchedulerBilling.PayClaims("Insurance", 0)
+        f.Show()
+        Try
+            Member(Of swComboBox)(f, "cmbInsurance").SelectedValue = s.Ins1
+            Member(Of ComboBox)(f, "cmbPayment").SelectedIndex = 0
+            Click(f, "pbSearchClaims_Click")
+            Run(f, "ShowClaimServiceDates", ClaimRow(Member(Of C1FlexGrid)(f, "fgClaimsList"), s.ClaimId))
+            Dim lines As C1FlexGrid = CType(Field(f, "_ChildItemsGrid"), C1FlexGrid)
+            Assert.Equal(20D, CDec(lines(1, "Writeoff")))
+            Edit(f, lines, 1, "PatientCoInsurance", 10D)
+            Edit(f, lines, 1, "PayorPayment", 50D)
+            Assert.Equal(30D, CDec(lines(1, "PatientCoInsurance")))
+            Assert.Equal(0D, CDec(lines(1, "NewBalance")))
         Finally
             f.Close()
         End Try
